@@ -1,4 +1,4 @@
-Imports GSUtility
+Imports SysUtility
 Imports System.IO
 
 Partial Public Class ClsLicense

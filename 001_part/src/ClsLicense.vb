@@ -3,7 +3,7 @@ Partial Public Class ClsLicense
     Private m_ProductLogo() As Byte
 
     ' 加密工具类
-    Private m_Cry As NorneTia.ClsCrypto
+    Private m_Cry As New NorneTia.ClsCrypto
 
     ' 为了简化流程，把需要保护的东西都放在本类中了：
     Private m_ProductName As String
@@ -22,7 +22,7 @@ Partial Public Class ClsLicense
 
 
     ' 为了防止USB检测绕过的入侵，检测USB是放在一个单独的DLL中，这里通过读取加密的数据看是否启用或者绕过了这个DLL的调用
-    Private m_DLLs As Dictionary(Of String, Boolean)
+    Private m_DLLs As New Dictionary(Of String, Boolean)
 
 
 End Class

@@ -14,7 +14,7 @@ Public Module ModNetwork
     'client 送&回應(buffer)
     '1.結尾結束
     Public Structure SocketMsgStructure
-        Public socket As ClsSocketClient
+        Public socket As ClsTcpClient
         Public ip As String
         Public port As Integer
         Public msg As String

@@ -4,7 +4,7 @@ Imports SysDBLib
 ''' Shared state for all units. The Delete tables keep copies of removed rows for saving. G_DicUnits
 ''' is keyed by paths joined with "\".
 ''' </summary>
-Module ModLang
+Public Module ModLang
     Public G_DBWorker As ClsDBWorker
     Public G_DTLangs As DataTable
     Public G_DTUnits As DataTable

@@ -27,20 +27,20 @@ Partial Class FrmAid
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(FrmAid))
         Me.TabDebug = New System.Windows.Forms.TabControl()
         Me.TpResponse = New System.Windows.Forms.TabPage()
-        Me.CDgvResponse = New GSAppCtl.CtlDataGridViewEx()
-        Me.colResponseTime = New GSAppCtl.DataGridViewColumnEx()
-        Me.colResponseIP = New GSAppCtl.DataGridViewColumnEx()
-        Me.colResponseMAC = New GSAppCtl.DataGridViewColumnEx()
-        Me.colResponseMsg = New GSAppCtl.DataGridViewColumnEx()
+        Me.CDgvResponse = New SysAppCtl.CtlDataGridViewEx()
+        Me.colResponseTime = New SysAppCtl.DataGridViewColumnEx()
+        Me.colResponseIP = New SysAppCtl.DataGridViewColumnEx()
+        Me.colResponseMAC = New SysAppCtl.DataGridViewColumnEx()
+        Me.colResponseMsg = New SysAppCtl.DataGridViewColumnEx()
         Me.TpDebug = New System.Windows.Forms.TabPage()
-        Me.CTxtDebuggerMsg = New GSAppCtl.CtlTextBox()
+        Me.CTxtDebuggerMsg = New SysAppCtl.CtlTextBox()
         Me.PlAids = New System.Windows.Forms.Panel()
         Me.CtlAids1 = New SysAid.CtlAids()
         Me.PlIPSelect = New System.Windows.Forms.Panel()
-        Me.CCboIPSelect = New GSAppCtl.CtlComboBox()
+        Me.CCboIPSelect = New SysAppCtl.CtlComboBox()
         Me.BtnIPSelect = New System.Windows.Forms.Button()
         Me.PlLang = New System.Windows.Forms.Panel()
-        Me.CCboLang = New GSAppCtl.CtlComboBox()
+        Me.CCboLang = New SysAppCtl.CtlComboBox()
         Me.CtlAid1 = New SysAid.CtlAid()
         Me.TmrAid = New System.Windows.Forms.Timer(Me.components)
         Me.TabDebug.SuspendLayout()
@@ -112,7 +112,7 @@ Partial Class FrmAid
         Me.colResponseTime.DataTable = Nothing
         Me.colResponseTime.Decimals = 0
         Me.colResponseTime.HeaderText = "时间"
-        Me.colResponseTime.InputMode = GSAppCtl.DataGridViewColumnEx.InputModeEnum.TextReadOnly
+        Me.colResponseTime.InputMode = SysAppCtl.DataGridViewColumnEx.InputModeEnum.None
         Me.colResponseTime.IsSerialNumber = False
         Me.colResponseTime.MinimumWidth = 120
         Me.colResponseTime.Name = "colResponseTime"
@@ -120,7 +120,7 @@ Partial Class FrmAid
         Me.colResponseTime.Resizable = System.Windows.Forms.DataGridViewTriState.[True]
         Me.colResponseTime.TextAlignment = System.Windows.Forms.DataGridViewContentAlignment.NotSet
         Me.colResponseTime.TextField = "TEXT"
-        Me.colResponseTime.TextFormat = GSAppCtl.ModAppCtl.TextFormatEnum.TextNoFormat
+        Me.colResponseTime.TextFormat = SysAppCtl.ModAppCtl.TextFormatEnum.Text
         Me.colResponseTime.ValueField = "VALUE"
         Me.colResponseTime.Width = 120
         '
@@ -131,14 +131,14 @@ Partial Class FrmAid
         Me.colResponseIP.DataTable = Nothing
         Me.colResponseIP.Decimals = 0
         Me.colResponseIP.HeaderText = "IP"
-        Me.colResponseIP.InputMode = GSAppCtl.DataGridViewColumnEx.InputModeEnum.TextReadOnly
+        Me.colResponseIP.InputMode = SysAppCtl.DataGridViewColumnEx.InputModeEnum.None
         Me.colResponseIP.IsSerialNumber = False
         Me.colResponseIP.MinimumWidth = 90
         Me.colResponseIP.Name = "colResponseIP"
         Me.colResponseIP.ReadOnly = True
         Me.colResponseIP.TextAlignment = System.Windows.Forms.DataGridViewContentAlignment.NotSet
         Me.colResponseIP.TextField = "TEXT"
-        Me.colResponseIP.TextFormat = GSAppCtl.ModAppCtl.TextFormatEnum.TextNoFormat
+        Me.colResponseIP.TextFormat = SysAppCtl.ModAppCtl.TextFormatEnum.Text
         Me.colResponseIP.ValueField = "VALUE"
         Me.colResponseIP.Width = 150
         '
@@ -149,14 +149,14 @@ Partial Class FrmAid
         Me.colResponseMAC.DataTable = Nothing
         Me.colResponseMAC.Decimals = 0
         Me.colResponseMAC.HeaderText = "MAC"
-        Me.colResponseMAC.InputMode = GSAppCtl.DataGridViewColumnEx.InputModeEnum.TextReadOnly
+        Me.colResponseMAC.InputMode = SysAppCtl.DataGridViewColumnEx.InputModeEnum.None
         Me.colResponseMAC.IsSerialNumber = False
         Me.colResponseMAC.MinimumWidth = 110
         Me.colResponseMAC.Name = "colResponseMAC"
         Me.colResponseMAC.ReadOnly = True
         Me.colResponseMAC.TextAlignment = System.Windows.Forms.DataGridViewContentAlignment.NotSet
         Me.colResponseMAC.TextField = "TEXT"
-        Me.colResponseMAC.TextFormat = GSAppCtl.ModAppCtl.TextFormatEnum.TextNoFormat
+        Me.colResponseMAC.TextFormat = SysAppCtl.ModAppCtl.TextFormatEnum.Text
         Me.colResponseMAC.ValueField = "VALUE"
         Me.colResponseMAC.Width = 110
         '
@@ -168,14 +168,14 @@ Partial Class FrmAid
         Me.colResponseMsg.DataTable = Nothing
         Me.colResponseMsg.Decimals = 0
         Me.colResponseMsg.HeaderText = "消息"
-        Me.colResponseMsg.InputMode = GSAppCtl.DataGridViewColumnEx.InputModeEnum.TextReadOnly
+        Me.colResponseMsg.InputMode = SysAppCtl.DataGridViewColumnEx.InputModeEnum.None
         Me.colResponseMsg.IsSerialNumber = False
         Me.colResponseMsg.MinimumWidth = 8
         Me.colResponseMsg.Name = "colResponseMsg"
         Me.colResponseMsg.ReadOnly = True
         Me.colResponseMsg.TextAlignment = System.Windows.Forms.DataGridViewContentAlignment.NotSet
         Me.colResponseMsg.TextField = "TEXT"
-        Me.colResponseMsg.TextFormat = GSAppCtl.ModAppCtl.TextFormatEnum.TextNoFormat
+        Me.colResponseMsg.TextFormat = SysAppCtl.ModAppCtl.TextFormatEnum.Text
         Me.colResponseMsg.ValueField = "VALUE"
         '
         'TpDebug
@@ -230,7 +230,7 @@ Partial Class FrmAid
         Me.CTxtDebuggerMsg.TextBackColor = System.Drawing.SystemColors.Window
         Me.CTxtDebuggerMsg.TextFont = New System.Drawing.Font("宋体", 9.0!)
         Me.CTxtDebuggerMsg.TextForeColor = System.Drawing.SystemColors.WindowText
-        Me.CTxtDebuggerMsg.TextFormat = GSAppCtl.ModAppCtl.TextFormatEnum.TextNoFormat
+        Me.CTxtDebuggerMsg.TextFormat = SysAppCtl.ModAppCtl.TextFormatEnum.Text
         Me.CTxtDebuggerMsg.Tooltip = ""
         Me.CTxtDebuggerMsg.UseSystemPasswordChar = False
         '
@@ -401,18 +401,18 @@ Partial Class FrmAid
     Friend WithEvents CtlAids1 As SysAid.CtlAids
     Friend WithEvents TabDebug As System.Windows.Forms.TabControl
     Friend WithEvents TpResponse As System.Windows.Forms.TabPage
-    Friend WithEvents CDgvResponse As GSAppCtl.CtlDataGridViewEx
-    Friend WithEvents colResponseTime As GSAppCtl.DataGridViewColumnEx
-    Friend WithEvents colResponseIP As GSAppCtl.DataGridViewColumnEx
-    Friend WithEvents colResponseMAC As GSAppCtl.DataGridViewColumnEx
-    Friend WithEvents colResponseMsg As GSAppCtl.DataGridViewColumnEx
+    Friend WithEvents CDgvResponse As SysAppCtl.CtlDataGridViewEx
+    Friend WithEvents colResponseTime As SysAppCtl.DataGridViewColumnEx
+    Friend WithEvents colResponseIP As SysAppCtl.DataGridViewColumnEx
+    Friend WithEvents colResponseMAC As SysAppCtl.DataGridViewColumnEx
+    Friend WithEvents colResponseMsg As SysAppCtl.DataGridViewColumnEx
     Friend WithEvents TpDebug As System.Windows.Forms.TabPage
-    Friend WithEvents CCboIPSelect As GSAppCtl.CtlComboBox
+    Friend WithEvents CCboIPSelect As SysAppCtl.CtlComboBox
     Friend WithEvents PlAids As System.Windows.Forms.Panel
     Friend WithEvents PlIPSelect As System.Windows.Forms.Panel
     Friend WithEvents BtnIPSelect As System.Windows.Forms.Button
-    Friend WithEvents CTxtDebuggerMsg As GSAppCtl.CtlTextBox
+    Friend WithEvents CTxtDebuggerMsg As SysAppCtl.CtlTextBox
     Friend WithEvents PlLang As System.Windows.Forms.Panel
-    Friend WithEvents CCboLang As GSAppCtl.CtlComboBox
+    Friend WithEvents CCboLang As SysAppCtl.CtlComboBox
     Friend WithEvents TmrAid As System.Windows.Forms.Timer
 End Class

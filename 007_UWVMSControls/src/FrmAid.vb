@@ -1,14 +1,14 @@
 Option Compare Text
 
 Imports System.ComponentModel
-Imports GSAppCtl.ModAppCtl
-Imports GSLang
-Imports GSUtility.ModUtility
+Imports SysAppCtl.ModAppCtl
+Imports SysLang
+Imports SysUtility.ModUtility
 Imports SysAid
 Imports System.Net
 Imports System.Runtime.InteropServices
 Imports System.Text
-Imports GSAppCtl
+Imports SysAppCtl
 
 Public Class FrmAid
 
@@ -121,7 +121,7 @@ Public Class FrmAid
             If receivedBytes((receivedBytes.Length - 2)) <> CByte(modulus >> 8) Then Exit Sub
             ' The last byte must equal Bin2Dec of the rightmost eight characters of
             ' Dec2Bin(modulus).
-            If receivedBytes(receivedBytes.Length - 1) <> GSUtility.ClsUtility.Bin2Dec(Strings.Right(GSUtility.ClsUtility.Dec2Bin(modulus), 8)) Then Exit Sub
+            If receivedBytes(receivedBytes.Length - 1) <> SysUtility.ClsUtility.Bin2Dec(Strings.Right(SysUtility.ClsUtility.Dec2Bin(modulus), 8)) Then Exit Sub
 
             Select Case cmd
                 Case &H35
@@ -632,13 +632,13 @@ Public Class FrmAid
         If formIcon <> curIconAttr Then
             ' Stopped before the message so the timer does not fire again while it is shown.
             TmrAid.Stop()
-            SysMsgBox(msg, SysMsgBoxStyle.SysMsgBoxInformation + SysMsgBoxStyle.SysMsgBoxOkOnly, caption)
+            SysMsgBox(msg, SysMsgBoxStyle.Information + SysMsgBoxStyle.OkOnly, caption)
             End
         End If
 
         If Not Me.Text.StartsWith(caption) Then
             TmrAid.Stop()
-            SysMsgBox(msg, SysMsgBoxStyle.SysMsgBoxInformation + SysMsgBoxStyle.SysMsgBoxOkOnly, caption)
+            SysMsgBox(msg, SysMsgBoxStyle.Information + SysMsgBoxStyle.OkOnly, caption)
             End
         End If
 

@@ -26,10 +26,10 @@ Partial Class FrmGPS
         Me.BtnStart = New System.Windows.Forms.Button()
         Me.BtnStop = New System.Windows.Forms.Button()
         Me.TmrSystem = New System.Windows.Forms.Timer(Me.components)
-        Me.CCboPorts = New GSAppCtl.CtlComboBox()
-        Me.CtlGPSInfo1 = New GSAppCtl.CtlGPSInfo()
-        Me.CtlGPSInfo2 = New GSAppCtl.CtlGPSInfo()
-        Me.CtlGPSInfo3 = New GSAppCtl.CtlGPSInfo()
+        Me.CCboPorts = New SysAppCtl.CtlComboBox()
+        Me.CtlGPSInfo1 = New SysAppCtl.CtlGPSInfo()
+        Me.CtlGPSInfo2 = New SysAppCtl.CtlGPSInfo()
+        Me.CtlGPSInfo3 = New SysAppCtl.CtlGPSInfo()
         Me.SuspendLayout()
         '
         'BtnStart
@@ -161,9 +161,9 @@ Partial Class FrmGPS
 
     Friend WithEvents BtnStart As Button
     Friend WithEvents BtnStop As Button
-    Friend WithEvents CCboPorts As GSAppCtl.CtlComboBox
+    Friend WithEvents CCboPorts As SysAppCtl.CtlComboBox
     Friend WithEvents TmrSystem As Timer
-    Friend WithEvents CtlGPSInfo1 As GSAppCtl.CtlGPSInfo
-    Friend WithEvents CtlGPSInfo2 As GSAppCtl.CtlGPSInfo
-    Friend WithEvents CtlGPSInfo3 As GSAppCtl.CtlGPSInfo
+    Friend WithEvents CtlGPSInfo1 As SysAppCtl.CtlGPSInfo
+    Friend WithEvents CtlGPSInfo2 As SysAppCtl.CtlGPSInfo
+    Friend WithEvents CtlGPSInfo3 As SysAppCtl.CtlGPSInfo
 End Class

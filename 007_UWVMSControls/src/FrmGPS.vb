@@ -1,9 +1,9 @@
 Option Compare Text
 
-Imports GSAppCtl
-Imports GSLang
-Imports GSNetwork
-Imports GSUtility
+Imports SysAppCtl
+Imports SysLang
+Imports SysNetwork
+Imports SysUtility
 Imports System.ComponentModel
 Imports System.Device.Location
 Imports System.Management

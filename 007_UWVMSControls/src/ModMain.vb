@@ -6,10 +6,10 @@ Imports System.IO
 Imports System.Drawing
 Imports System.Drawing.Imaging
 Imports System.Runtime.InteropServices
-Imports GSAppCtl.ModAppCtl
-Imports GSNetwork.ModNetwork
-Imports GSLang.ModLang
-Imports GSUtility.ModUtility
+Imports SysAppCtl.ModAppCtl
+Imports SysNetwork.ModNetwork
+Imports SysLang.ModLang
+Imports SysUtility.ModUtility
 
 Module ModMain
     Public Const G_UDP_LISTEN_PORT As Integer = 26177
@@ -17,8 +17,8 @@ Module ModMain
     Public G_Host As List(Of String)
     Public G_Main As Form
     Public G_FrmAid As FrmAid
-    Public G_LangWK As GSLang.ClsLangWorker
-    Public G_Log As GSUtility.ClsLog
+    Public G_LangWK As SysLang.ClsLangWorker
+    Public G_Log As SysUtility.ClsLog
     Public G_Title, G_VERSION As String
 
     <DllImport("user32.dll", SetLastError:=False)> _
@@ -37,7 +37,7 @@ Module ModMain
         G_Title = "BARLUS"
         G_VERSION = System.Reflection.Assembly.GetExecutingAssembly().GetName().Version.ToString
 
-        G_Log = New GSUtility.ClsLog
+        G_Log = New SysUtility.ClsLog
         G_Log.Init(Application.StartupPath + "\Logs", Application.ProductName)
         G_Log.WriteLog("UW VMS Controls Version:" & vbTab & G_VERSION)
         ' UBound is the highest index, so a value above zero means a second process with this name
@@ -97,7 +97,7 @@ Module ModMain
 
         If ExistsFile(Application.StartupPath + "\lang.db") Then
             Dim vLANG As String = GetConfigValue("LANG")
-            G_LangWK = New GSLang.ClsLangWorker(Application.StartupPath + "\lang.db")
+            G_LangWK = New SysLang.ClsLangWorker(Application.StartupPath + "\lang.db")
             ' An empty or non-numeric LANG setting falls back to language 0.
             If IsNumeric(vLANG) Then
                 G_LangWK.CurrentLangID = CInt(vLANG)
