@@ -120,6 +120,12 @@ Module ModMain
             G_Main.StartPosition = FormStartPosition.CenterScreen
             TryCast(G_Main, FrmNetworkDebugger).Init()
             Application.Run(G_Main)
+        ElseIf (ExistsFile(Application.StartupPath & "\GPSMAIN")) Then
+            G_Log.WriteLog("New FrmGPS")
+            G_Main = New FrmGPS
+            G_Main.StartPosition = FormStartPosition.CenterScreen
+            TryCast(G_Main, FrmGPS).Init()
+            Application.Run(G_Main)
         Else
             SysMsgBox(G_LangWK.GetUnit("msgs").GetUnit("00039").GetText, MsgBoxStyle.Information, G_Title)
         End If
