@@ -1,13 +1,16 @@
 #!/bin/bash
 # Installs what a fresh Debian machine needs, builds every part and runs the tests under mono,
 # inside a network namespace of their own (no datagram leaves the machine) and under Xvfb.
+# The runner is copied beside the tests, so the program's own paths (Application.StartupPath)
+# are the tests' folder. Arguments go to the runner (for example -method "*Search*").
 set -eo pipefail
 cd "$(dirname "$0")"
-if [ "$(id -u)" = 0 ] && ! { command -v mono && command -v xvfb-run && command -v sqlite3 && command -v socat && command -v unshare; } >/dev/null; then
+if [ "$(id -u)" = 0 ] && ! { command -v mono && command -v xvfb-run && command -v sqlite3 && command -v socat && command -v unshare && command -v ip; } >/dev/null; then
   apt-get update -qq
   DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb xauth sqlite3 libsqlite3-0 socat iproute2 >/dev/null
 fi
 dotnet build UWVMSControls.slnx -nologo -v q
-RUNNER=$(ls ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe)
+cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* tests/bin/Debug/
+cd tests/bin/Debug
 export MONO_IOMAP=all
-unshare -n bash -c "ip link set lo up && xvfb-run -a -s '-screen 0 1280x1024x24' mono '$RUNNER' tests/bin/Debug/Tests.dll -parallel none $*" 2>&1 | tee /tmp/uwvms-tests.log
+unshare -n bash -c 'ip link set lo up && exec xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe Tests.dll -parallel none "$@"' runner "$@" 2>&1 | tee /tmp/uwvms-tests.log

@@ -134,8 +134,9 @@ Public Sub New()
         End Get
         Set(ByVal Value As String)
             ToolTip1.Tag = Value
-            ' Setting the text shows the tooltip at once.
-            ToolTip1.Show(Tooltip, Txt)
+            ' Setting the text shows the tooltip at once, once the box stands on a form (before
+            ' that, Mono's ToolTip.Show throws where Windows shows nothing).
+            If Txt.FindForm() IsNot Nothing Then ToolTip1.Show(Tooltip, Txt)
         End Set
     End Property
 
