@@ -23,7 +23,9 @@ Public Class AidTests
     Public Sub New()
         m_Stub = StartStub("AidDevice.exe", MAC1 & ",10.0.0.11 " & MAC2 & ",10.0.0.12")
         m_Aid = New ClsAid
-        m_Aid.Init(New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db")))
+        Dim langWK As New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        langWK.CurrentLangID = 0
+        m_Aid.Init(langWK)
         m_Aid.AddUdpIP("127.0.0.1")
     End Sub
 
