@@ -27,3 +27,23 @@ Public Module Helpers
         Return condition()
     End Function
 End Module
+
+Public Module FormHelpers
+    ''' <summary>A control that a form or user control holds as a Friend member.</summary>
+    Public Function Member(Of T)(ByVal owner As Object, ByVal name As String) As T
+        Dim flags = Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public Or Reflection.BindingFlags.NonPublic
+        Dim prop = owner.GetType().GetProperty(name, flags)
+        If prop IsNot Nothing Then Return CType(prop.GetValue(owner), T)
+        Return CType(owner.GetType().GetField(name, flags).GetValue(owner), T)
+    End Function
+
+    ''' <summary>Sets a field of the program's ModMain, which is Friend.</summary>
+    Public Sub SetMainField(ByVal name As String, ByVal value As Object)
+        Dim modMain = GetType(UWVMSControls.FrmAid).Assembly.GetType("UWVMSControls.ModMain")
+        modMain.GetField(name).SetValue(Nothing, value)
+    End Sub
+
+    Public Function ReadConfig(ByVal key As String) As String
+        Return SysUtility.modUtility.GetConfigValue(key)
+    End Function
+End Module

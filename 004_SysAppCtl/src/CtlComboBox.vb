@@ -37,7 +37,9 @@ Public Class CtlComboBox
     ''' right caption at 220.
     ''' </summary>
     Private Sub SetSize()
-        Height = Cbo.Height
+        ' Where the parent's docking sets the height, the control leaves it: under Mono the two
+        ' would set it back and forth for many seconds.
+        If Dock <> DockStyle.Fill AndAlso Dock <> DockStyle.Left AndAlso Dock <> DockStyle.Right Then Height = Cbo.Height
 
         LblCaptionL.Left = 0
         LblCaptionL.Top = 0

@@ -118,6 +118,8 @@ Public Class CtlAids
     End Sub
 
     Private Sub CDgvAids_SelectionChanged(sender As Object, e As EventArgs) Handles CDgvAids.SelectionChanged
+        ' The grid clears its selection when the form is disposed.
+        If Disposing Then Exit Sub
         If CDgvAids.SelectedRows.Count = 0 Then
             SelectedIP = ""
             SelectedMac = ""
@@ -128,7 +130,7 @@ Public Class CtlAids
         SelectedIP = CStr(row.Cells(colIP.Name).Value)
         SelectedMac = CStr(row.Cells(colMAC.Name).Value)
         Dim info As ClsAid.ClsAidInfo = Nothing
-        m_Infos.TryGetValue(SelectedMac, info)
+        If Not String.IsNullOrEmpty(SelectedMac) Then m_Infos.TryGetValue(SelectedMac, info)
         RaiseEvent AidSelectedEvent(SelectedMac, SelectedIP, info)
     End Sub
 
