@@ -154,11 +154,10 @@ Public Class CtlAids
         If HasSelection() Then RaiseEvent AidRestartEvent(SelectedMac, SelectedIP)
     End Sub
 
-    ''' <summary>Sent only when all three boxes hold an address.</summary>
+    ''' <summary>Sent only when all three boxes hold four numbers (a field can be left empty).</summary>
     Private Sub BtnNetworkModify_Click(sender As Object, e As EventArgs) Handles BtnNetworkModify.Click
-        Dim parsed As Net.IPAddress = Nothing
         For Each box As SysAppCtl.CtlIPv4Box In {CIPNewIP, CIPNewMask, CIPNewGateway}
-            If Not Net.IPAddress.TryParse(box.Text, parsed) OrElse box.Text.Split("."c).Length <> 4 Then Exit Sub
+            If box.Text.Split("."c).Count(Function(part) IsNumeric(part)) <> 4 Then Exit Sub
         Next
         If HasSelection() Then RaiseEvent AidNetworkModifyEvent(SelectedMac, SelectedIP, CIPNewIP.Text, CIPNewMask.Text, CIPNewGateway.Text)
     End Sub
