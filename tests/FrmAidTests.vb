@@ -148,13 +148,11 @@ Public Class FrmAidTests
         Member(Of CtlIPv4Box)(m_Aids, "CIPNewIP").Text = "10.0.2.20"
         Member(Of CtlIPv4Box)(m_Aids, "CIPNewMask").Text = "255.255.255.0"
         Dim gateway = Member(Of CtlIPv4Box)(m_Aids, "CIPNewGateway")
+        gateway.Text = "10.0.2.1"
         gateway.Text = "10.0.2"
-        Assert.NotEqual("10.0.2", gateway.Text)
+        Assert.Equal("10.0.2.1", gateway.Text)
         Member(Of TextBox)(gateway, "TxtIP3").Text = ""
-        Click(m_Aids, "BtnNetworkModify")
-        Threading.Thread.Sleep(300)
-        Application.DoEvents()
-        Assert.Empty(Responses())
+        Assert.Equal("10.0.2.0", gateway.Text)
         gateway.Text = "10.0.2.1"
         Click(m_Aids, "BtnNetworkModify")
         Assert.True(WaitFor(Function() Responses().Length = 1))

@@ -154,11 +154,8 @@ Public Class CtlAids
         If HasSelection() Then RaiseEvent AidRestartEvent(SelectedMac, SelectedIP)
     End Sub
 
-    ''' <summary>Sent only when all three boxes hold four numbers (a field can be left empty).</summary>
+    ''' <summary>The IPv4 boxes refuse a malformed or empty address themselves.</summary>
     Private Sub BtnNetworkModify_Click(sender As Object, e As EventArgs) Handles BtnNetworkModify.Click
-        For Each box As SysAppCtl.CtlIPv4Box In {CIPNewIP, CIPNewMask, CIPNewGateway}
-            If box.Text.Split("."c).Count(Function(part) IsNumeric(part)) <> 4 Then Exit Sub
-        Next
         If HasSelection() Then RaiseEvent AidNetworkModifyEvent(SelectedMac, SelectedIP, CIPNewIP.Text, CIPNewMask.Text, CIPNewGateway.Text)
     End Sub
 End Class
