@@ -68,12 +68,12 @@ Public Class FrmNetworkDebugger
     End Sub
 
     ''' <summary>
-    ''' A Custom exchange ends its connection, so the next one connects again.
+    ''' A Custom exchange ends its connection, so each one connects anew.
     ''' </summary>
     Private Sub BtnTcpSend_Click(sender As Object, e As EventArgs) Handles BtnTcpSend.Click
         Try
             If CustomMode Then
-                If m_Tcp Is Nothing OrElse Not m_Tcp.Connected Then m_Tcp = New ClsTcpClient(CTxtRemoteIP.Text, CInt(Val(CTxtRemotePort.Text)), ClsTcpClient.TcpClientModeEnum.Custom)
+                m_Tcp = New ClsTcpClient(CTxtRemoteIP.Text, CInt(Val(CTxtRemotePort.Text)), ClsTcpClient.TcpClientModeEnum.Custom)
                 Dim reply() As Byte = Nothing
                 m_Tcp.Send(StringToBytes(CTxtSend.Text), ClsTcpClient.TcpClientCommandEnum.CMD_BYTE, reply)
                 AddLine("TCP < " & If(reply Is Nothing, "", BytesToString(reply)))
