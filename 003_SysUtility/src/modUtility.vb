@@ -351,12 +351,12 @@ Public Module modUtility
             process.StartInfo = startInfo
             process.Start()
 
-            ' 等待进程执行完毕
-            process.WaitForExit()
-
-            ' 获取命令执行的输出
+            ' 获取命令执行的输出 (read before waiting: a full pipe would otherwise stop the command)
             Dim output As String = process.StandardOutput.ReadToEnd()
             Dim errorOutput As String = process.StandardError.ReadToEnd()
+
+            ' 等待进程执行完毕
+            process.WaitForExit()
 
             ' 打印输出结果
             Console.WriteLine("输出:")

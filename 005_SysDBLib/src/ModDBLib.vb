@@ -200,7 +200,13 @@ Public Module ModDBLib
 			.WriteIndented = True
 		}
 
-		Dim json As String = JsonSerializer.Serialize(ds, options)
+		' System.Text.Json can't serialize a DataSet itself (its properties form cycles), so each
+		' table is written as {"TableName":[{...}],...}, the shape JsonToDataSet reads back.
+		Dim data As New Dictionary(Of String, Object)
+		For Each dt As DataTable In ds.Tables
+			data(dt.TableName) = dt.AsEnumerable().Select(Function(row) dt.Columns.Cast(Of DataColumn)().ToDictionary(Function(col) col.ColumnName, Function(col) row(col))).ToList()
+		Next
+		Dim json As String = JsonSerializer.Serialize(data, options)
 
 		Return json
 	End Function
