@@ -14,4 +14,5 @@ gcc -shared -fPIC -O2 -o stubs/GpsModule/bin/Debug/libptymodem.so stubs/GpsModul
 cp ~/.nuget/packages/xunit.runner.console/2.9.3/tools/net48/* tests/bin/Debug/
 cd tests/bin/Debug
 export MONO_IOMAP=all
+export LD_PRELOAD="$PWD/../../../stubs/GpsModule/bin/Debug/libptymodem.so"
 unshare -n bash -c 'ip link set lo up && exec xvfb-run -a -s "-screen 0 1280x1024x24" mono xunit.console.exe Tests.dll -parallel none "$@"' runner "$@" 2>&1 | tee /tmp/uwvms-tests.log

@@ -4,14 +4,15 @@
 '   socat pty,raw,echo=0,link=/dev/ttyUSB9 pty,raw,echo=0,link=/tmp/gps-module &
 '   mono GpsModule.exe /tmp/gps-module 3114.5678 N 12128.1234 E 12.5 7
 ' Arguments: its end of the pair, latitude (ddmm.mmmm) and N/S, longitude (dddmm.mmmm) and E/W,
-' altitude in metres, satellites in use. Each AT command is answered "OK"; after AT+CGPS=1 it
-' sends a GGA and an RMC sentence (valid checksums, the current UTC time) every second, until
-' AT+CGPS=0. It writes "ready" once the port is open.
+' altitude in metres, satellites in use. Each AT command is answered "OK", and a GGA and an RMC
+' sentence (valid checksums, the current UTC time) go out every second. They go out whether or not
+' AT+CGPS=1 was sent: Mono's SerialPort.ReadExisting waits for data when none is pending, and
+' FrmGPS reads before its first command and after its last. It writes "ready" once the port is
+' open.
 Imports System.IO
 Imports System.Text
 
 Module GpsModule
-    Private m_Running As Boolean
     Private m_Port As FileStream
     Private ReadOnly m_Lock As New Object
 
@@ -29,8 +30,6 @@ Module GpsModule
                 Dim command As String = line.ToString().Trim().ToUpperInvariant()
                 line.Clear()
                 If command.StartsWith("AT") Then
-                    If command = "AT+CGPS=1" Then m_Running = True
-                    If command = "AT+CGPS=0" Then m_Running = False
                     Write("OK" & vbCrLf)
                 End If
             Else
@@ -58,7 +57,6 @@ Module GpsModule
     Private Sub SendSentences(args As String())
         Do
             Threading.Thread.Sleep(1000)
-            If Not m_Running Then Continue Do
             Dim utc As Date = Date.UtcNow
             Dim time As String = utc.ToString("HHmmss") & ".00"
             Write(Sentence("GPGGA," & time & "," & args(1) & "," & args(2) & "," & args(3) & "," & args(4) & ",1," & args(6) & ",0.9," & args(5) & ",M,0.0,M,,"))
