@@ -28,10 +28,7 @@ Public Class FrmGPSTests
 
     <Fact>
     Public Sub ThePortIsListedAndStartShowsThePositionUntilStop()
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Dim langWK As New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
-        langWK.CurrentLangID = 0
-        SetMainField("G_LangWK", langWK)
+        PrepareProgramForm()
         Using form As New UWVMSControls.FrmGPS
             form.Init()
             form.Show()

@@ -9,10 +9,7 @@ Public Class FrmNetworkDebuggerTests
 
     <Fact>
     Public Sub TcpBothModesUdpAndPingWorkFromTheScreen()
-        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-        Dim langWK As New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
-        langWK.CurrentLangID = 0
-        SetMainField("G_LangWK", langWK)
+        PrepareProgramForm()
         Using form As New UWVMSControls.FrmNetworkDebugger
             form.Init()
             form.Show()

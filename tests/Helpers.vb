@@ -47,3 +47,16 @@ Public Module FormHelpers
         Return SysUtility.modUtility.GetConfigValue(key)
     End Function
 End Module
+
+Public Module ProgramFormHelpers
+    ''' <summary>
+    ''' As under Application.Run: workers report on the window's thread (not to the test's own
+    ''' context), and the program's G_LangWK reads English.
+    ''' </summary>
+    Public Sub PrepareProgramForm()
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+        Dim langWK As New SysLang.ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        langWK.CurrentLangID = 0
+        SetMainField("G_LangWK", langWK)
+    End Sub
+End Module
