@@ -1,0 +1,131 @@
+Imports SysAppCtl
+Imports SysAppCtl.ModAppCtl
+Imports SysLang
+Imports Xunit
+
+''' <summary>SysAppCtl's controls and dialogs through their own members, on a form under Xvfb.</summary>
+Public Class ControlTests
+    Private Shared Function OnForm(Of T As Control)(ctl As T) As T
+        Dim form As New Form
+        Dim other As New Button
+        form.Controls.Add(other)
+        ctl.Top = 40
+        form.Controls.Add(ctl)
+        form.Show()
+        ' The focus stays off the control, as after a user's edit.
+        other.Focus()
+        Return ctl
+    End Function
+
+    <Fact>
+    Public Sub TextBoxFormatsNumbersFromCode()
+        Dim box = OnForm(New CtlTextBox)
+        box.TextFormat = TextFormatEnum.Number
+        box.Decimals = 3
+        box.Separator = True
+        box.Text = "1234.5"
+        Assert.Equal("1,234.500", box.Text)
+        box.Text = "abc"
+        Assert.Equal("0.000", box.Text)
+        box.TextFormat = TextFormatEnum.Int
+        box.Separator = False
+        box.Text = "2.5"
+        Assert.Equal("2", box.Text)
+        box.IsReadOnly = True
+        Assert.True(box.IsReadOnly)
+        box.CaptionL = "Amount"
+        Assert.Equal("Amount", box.CaptionL)
+        box.Tooltip = "tip"
+        Assert.Equal("tip", box.Tooltip)
+        box.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ComboBoxItemsValuesAndSelection()
+        Dim combo = OnForm(New CtlComboBox)
+        Dim changes = 0
+        AddHandler combo.SelectedIndexChanged, Sub(s, e) changes += 1
+        combo.AddItem("English", "0", -1)
+        combo.AddItem("中文", "1", -1)
+        combo.SelectedValue = "1"
+        Assert.Equal(1, combo.SelectedIndex)
+        Assert.Equal("中文", combo.Text)
+        combo.SelectedIndex = 0
+        Assert.Equal("0", combo.SelectedValue)
+        Assert.Equal(2, changes)
+        combo.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub AddressBoxesTakeAndGiveTheirText()
+        Dim ip = OnForm(New CtlIPv4Box)
+        ip.Text = "192.168.10.20"
+        Assert.Equal("192.168.10.20", ip.Text)
+        ip.Text = "1.2.3"
+        Assert.Equal("192.168.10.20", ip.Text)
+        ip.Text = "300.1.1.1"
+        Assert.Equal("223.1.1.1", ip.Text)
+        Dim mac = OnForm(New CtlMACBox)
+        mac.Text = "AA:BB:CC:00:11:22"
+        Assert.Equal("AA:BB:CC:00:11:22", mac.Text)
+        ip.FindForm().Close()
+        mac.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub GridRowsAreAddedAndInserted()
+        Dim grid = OnForm(New CtlDataGridViewEx)
+        grid.AddColumn("colName", "Name")
+        grid.AddNewRow().Cells("colName").Value = "b"
+        grid.AddNewRow().Cells("colName").Value = "c"
+        grid.InsertNewRow(0).Cells("colName").Value = "a"
+        Assert.Equal({"a", "b", "c"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        grid.FindForm().Close()
+    End Sub
+
+    ''' <summary>Answers the dialog that opens next, from inside its modal loop.</summary>
+    Private Shared Sub AnswerNextDialog(answer As Action(Of Form))
+        Dim timer As New Timer With {.Interval = 100}
+        AddHandler timer.Tick, Sub()
+                                   Dim dialog = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) TypeOf f Is FrmMsgBox OrElse TypeOf f Is FrmInputBox)
+                                   If dialog Is Nothing Then Exit Sub
+                                   timer.Stop()
+                                   answer(dialog)
+                               End Sub
+        timer.Start()
+    End Sub
+
+    <Fact>
+    Public Sub MessageBoxShowsItsButtonsAndReturnsTheOneClicked()
+        G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        G_LangWK.CurrentLangID = 0
+        Dim seen As String = Nothing
+        AnswerNextDialog(Sub(dialog)
+                             seen = Member(Of Button)(dialog, "BtnYes").Text & "/" & Member(Of Button)(dialog, "BtnNo").Text & "/" & Member(Of Button)(dialog, "BtnOK").Visible
+                             Member(Of Button)(dialog, "BtnNo").PerformClick()
+                         End Sub)
+        Assert.Equal(SysMsgBoxResult.No, SysMsgBox("Go on?", SysMsgBoxStyle.YesNo, "Question"))
+        Assert.Equal("Yes/No/False", seen)
+        AnswerNextDialog(Sub(dialog) Member(Of Button)(dialog, "BtnOK").PerformClick())
+        Assert.Equal(SysMsgBoxResult.OK, SysMsgBox("Done", SysMsgBoxStyle.Information Or SysMsgBoxStyle.OkOnly, "Info"))
+    End Sub
+
+    <Fact>
+    Public Sub InputBoxGivesTheTypedTextOnOkAndNothingOnCancel()
+        G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        G_LangWK.CurrentLangID = 1
+        Dim caption As String = Nothing
+        AnswerNextDialog(Sub(dialog)
+                             caption = Member(Of Button)(dialog, "BtnOK").Text
+                             Member(Of CtlTextBox)(dialog, "CTxtInputText").Text = "typed"
+                             Member(Of Button)(dialog, "BtnOK").PerformClick()
+                         End Sub)
+        Assert.Equal("typed", SysInputBox("Name?", "Input"))
+        Assert.Equal("确定", caption)
+        AnswerNextDialog(Sub(dialog)
+                             Member(Of CtlTextBox)(dialog, "CTxtInputText").Text = "typed"
+                             Member(Of Button)(dialog, "BtnCancel").PerformClick()
+                         End Sub)
+        Assert.Equal("", SysInputBox("Name?", "Input"))
+    End Sub
+End Class
