@@ -83,6 +83,12 @@ Public Class ControlTests
         grid.FindForm().Close()
     End Sub
 
+    ''' <summary>The dialogs take their captions from ModAppCtl.G_LangWK.</summary>
+    Private Shared Sub UseDialogLanguage(langID As Integer)
+        G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        G_LangWK.CurrentLangID = langID
+    End Sub
+
     ''' <summary>Answers the dialog that opens next, from inside its modal loop.</summary>
     Private Shared Sub AnswerNextDialog(answer As Action(Of Form))
         Dim timer As New Timer With {.Interval = 100}
@@ -97,8 +103,7 @@ Public Class ControlTests
 
     <Fact>
     Public Sub MessageBoxShowsItsButtonsAndReturnsTheOneClicked()
-        G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
-        G_LangWK.CurrentLangID = 0
+        UseDialogLanguage(0)
         Dim seen As String = Nothing
         AnswerNextDialog(Sub(dialog)
                              seen = Member(Of Button)(dialog, "BtnYes").Text & "/" & Member(Of Button)(dialog, "BtnNo").Text & "/" & Member(Of Button)(dialog, "BtnOK").Visible
@@ -112,8 +117,7 @@ Public Class ControlTests
 
     <Fact>
     Public Sub InputBoxGivesTheTypedTextOnOkAndNothingOnCancel()
-        G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
-        G_LangWK.CurrentLangID = 1
+        UseDialogLanguage(1)
         Dim caption As String = Nothing
         AnswerNextDialog(Sub(dialog)
                              caption = Member(Of Button)(dialog, "BtnOK").Text
