@@ -133,3 +133,86 @@ Public Class ControlTests
         Assert.Equal("", SysInputBox("Name?", "Input"))
     End Sub
 End Class
+
+''' <summary>The value controls of SysAppCtl that no screen of the program uses.</summary>
+Public Class ValueControlTests
+    Private Shared Function OnForm(Of T As Control)(ctl As T) As T
+        Dim form As New Form
+        form.Controls.Add(ctl)
+        form.Show()
+        Return ctl
+    End Function
+
+    <Fact>
+    Public Sub DateTimeBoxKeepsTheDateTheTimeOrBoth()
+        Dim box = OnForm(New CtlDateTimeBox)
+        box.DateTimeStyle = CtlDateTimeBox.DateTimeStyleEnum.DateOnly
+        box.Value = New Date(2026, 12, 15, 7, 8, 9)
+        Assert.Equal(New Date(2026, 12, 15), box.Value)
+        Assert.Equal("20261215", box.yyyyMMdd)
+        box.DateTimeStyle = CtlDateTimeBox.DateTimeStyleEnum.DateTime
+        Assert.Equal("20261215070809", box.yyyyMMddHHmmss)
+        box.DateTimeStyle = CtlDateTimeBox.DateTimeStyleEnum.TimeOnly
+        Assert.Equal("070809", box.HHmmss)
+        box.Value = Nothing
+        Assert.Equal(New Date(1900, 1, 1), box.Value)
+        box.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ScrollTrackProgressSwitchAndCheckBoxHoldTheirValues()
+        Dim scroll = OnForm(New CtlScrollTextBox)
+        scroll.Minimum = 0
+        scroll.Maximum = 10
+        Dim changes = 0
+        AddHandler scroll.ValueChanged, Sub(s, e) changes += 1
+        scroll.Value = 7
+        scroll.Value = 50
+        Assert.Equal(10, scroll.Value)
+        Assert.Equal(2, changes)
+        Dim track = OnForm(New CtlTrackBar)
+        track.Maximum = 20
+        track.Value = 12
+        Assert.Equal(12, track.Value)
+        Dim bar = OnForm(New CtlProgressBar)
+        bar.Maximum = 4
+        bar.Value = 3
+        Assert.Equal(3, bar.Value)
+        Dim switch = OnForm(New CtlSwitch)
+        Dim switched = 0
+        AddHandler switch.CheckedChanged, Sub(s, e) switched += 1
+        switch.Checked = True
+        Assert.True(switch.Checked)
+        Assert.Equal(1, switched)
+        Dim check = OnForm(New CtlCheckBox)
+        check.Checked = True
+        Assert.True(check.Checked)
+        Dim button = OnForm(New CtlButton)
+        button.Text = "Go"
+        Assert.Equal("Go", button.Text)
+        Dim pic = OnForm(New CtlPicButton)
+        pic.CheckMode = True
+        pic.Checked = True
+        Assert.True(pic.Checked)
+        For Each ctl As Control In {scroll, track, bar, switch, check, button, pic}
+            ctl.FindForm().Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub GpsInfoShowsWhatItIsGiven()
+        Dim info = OnForm(New CtlGPSInfo)
+        Dim langWK As New SysLang.ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
+        langWK.CurrentLangID = 1
+        info.Init(langWK)
+        info.SetLang()
+        info.Sats = 9
+        info.Altitude = 3.5D
+        info.LatitudeDMS = "31°14'34.0680""N"
+        Assert.Equal(9, info.Sats)
+        Assert.Equal(3.5D, info.Altitude)
+        Assert.Equal("31°14'34.0680""N", info.LatitudeDMS)
+        Assert.Equal("纬度", Member(Of CtlTextBox)(info, "CTxtLatitude").CaptionL)
+        info.FindForm().Close()
+    End Sub
+End Class
