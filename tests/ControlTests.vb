@@ -73,13 +73,20 @@ Public Class ControlTests
     End Sub
 
     <Fact>
-    Public Sub GridRowsAreAddedAndInserted()
+    Public Sub GridRowsAreAddedInsertedNumberedAndMoved()
         Dim grid = OnForm(New CtlDataGridViewEx)
+        Dim serial = grid.AddColumn("colNo", "No")
+        serial.IsSerialNumber = True
         grid.AddColumn("colName", "Name")
         grid.AddNewRow().Cells("colName").Value = "b"
         grid.AddNewRow().Cells("colName").Value = "c"
         grid.InsertNewRow(0).Cells("colName").Value = "a"
-        Assert.Equal({"a", "b", "c"}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        Assert.Equal({"a", "b", "c"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        Assert.Equal(1, grid.Rows(0).Cells("colNo").Value)
+        ' A typed serial number moves its row there: "c" to the first place.
+        grid.Rows(2).Cells("colNo").Value = 1
+        Assert.Equal({"c", "a", "b"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        Assert.Equal({1, 2, 3}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
         grid.FindForm().Close()
     End Sub
 

@@ -796,30 +796,32 @@ Public Class CtlDataGridViewEx
                 End If
                 If TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).IsSerialNumber Then
                     ' A serial cell must hold numeric text, because CInt converts it here. The
-                    ' number is used as the target row index.
-                    If CInt(serialNumber) <> e.RowIndex Then
-                        If CInt(serialNumber) > Me.Rows.Count - 1 Then
-                            ' A number past the last index is replaced by Rows.Count - 1, and the
-                            ' row is not moved.
-                            cell.Value = Me.Rows.Count - 1
+                    ' number is 1-based, as AddNewRow, InsertNewRow and RemoveRow write it, so
+                    ' the target row index is one less.
+                    Dim target As Integer = CInt(serialNumber) - 1
+                    If target <> e.RowIndex Then
+                        If target > Me.Rows.Count - 1 Then
+                            ' A number past the last row is replaced by the last row's number,
+                            ' and the row is not moved.
+                            cell.Value = Me.Rows.Count
                         Else
                             '重新安插、重置序號
-                            If CInt(serialNumber) > e.RowIndex Then
+                            If target > e.RowIndex Then
                                 For r As Integer = e.RowIndex + 1 To Rows.Count - 1
-                                    Me.Rows(r).Cells(e.ColumnIndex).Value = r - 1
+                                    Me.Rows(r).Cells(e.ColumnIndex).Value = r
                                 Next
                             Else
-                                For r As Integer = CInt(serialNumber) To e.RowIndex - 1
-                                    Me.Rows(r).Cells(e.ColumnIndex).Value = r + 1
+                                For r As Integer = target To e.RowIndex - 1
+                                    Me.Rows(r).Cells(e.ColumnIndex).Value = r + 2
                                 Next
                             End If
                             ' The same row object is removed and inserted again at the typed
                             ' index.
                             Me.Rows.Remove(row)
-                            Me.Rows.Insert(CInt(serialNumber), row)
+                            Me.Rows.Insert(target, row)
                             ' The open text editor is pointed at the moved row's cell so later
                             ' writes reach that row.
-                            m_TxtInput.Tag = Me.Rows(CInt(serialNumber)).Cells(e.ColumnIndex)
+                            m_TxtInput.Tag = Me.Rows(target).Cells(e.ColumnIndex)
                         End If
                     End If
                 End If
