@@ -4,7 +4,7 @@ Imports SysNetwork.ModNetwork
 
 ''' <summary>
 ''' The program's screen for SysNetwork: a TCP client (Normal or Custom mode), UDP bind, broadcast
-''' and receive, and a ping. Everything received, and every error, goes to CTxtReceived.
+''' and receive, and a ping. Everything received, and every error, goes to TxtReceived.
 ''' </summary>
 Public Class FrmNetworkDebugger
 
@@ -23,10 +23,10 @@ Public Class FrmNetworkDebugger
     Public Sub SetLang()
         Dim unit As ClsLangUnit = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmNetworkDebugger")
         Text = unit.GetUnit("Title").GetText()
-        For Each ctl As Control In {BtnConnect, BtnClose, BtnTcpSend, BtnPing, BtnBind, BtnUdpClose, BtnBroadcast}
+        For Each ctl As Control In {BtnConnect, BtnClose, BtnTcpSend, BtnPing, BtnBind, BtnUdpClose, BtnBroadcast, LblReceived}
             ctl.Text = unit.GetUnit(ctl.Name).GetText()
         Next
-        For Each box As SysAppCtl.CtlBaseWithCaption In {CTxtRemoteIP, CTxtRemotePort, CCboMode, CTxtLocalIP, CTxtLocalPort, CTxtBroadcastPort, CTxtSend, CTxtReceived}
+        For Each box As SysAppCtl.CtlBaseWithCaption In {CTxtRemoteIP, CTxtRemotePort, CCboMode, CTxtLocalIP, CTxtLocalPort, CTxtBroadcastPort, CTxtSend}
             box.CaptionL = unit.GetUnit(box.Name).GetText()
         Next
     End Sub
@@ -39,7 +39,7 @@ Public Class FrmNetworkDebugger
         If InvokeRequired Then
             Invoke(New AddLineDelegate(AddressOf AddLine), line)
         Else
-            CTxtReceived.Text &= line & vbCrLf
+            TxtReceived.AppendText(line & vbCrLf)
         End If
     End Sub
 
