@@ -90,6 +90,35 @@ Public Class ControlTests
         grid.FindForm().Close()
     End Sub
 
+    <Fact>
+    Public Sub GridEditorWritesTheCellOnInputOkAndRemoveRowRenumbers()
+        Dim grid = OnForm(New CtlDataGridViewEx)
+        grid.AllowDisplayInput = True
+        Dim serial = grid.AddColumn("colNo", "No")
+        serial.IsSerialNumber = True
+        Dim name = grid.AddColumn("colName", "Name")
+        name.AllowDisplayInput = True
+        name.AllowEdit = True
+        name.InputMode = DataGridViewColumnEx.InputModeEnum.TextBox
+        For Each value In {"a", "b", "c"}
+            grid.AddNewRow().Cells("colName").Value = value
+        Next
+        Dim completed As String = Nothing
+        AddHandler grid.CellInputCompleted, Sub(cell, cancelled, changed) completed = cell.Value & "/" & changed
+        grid.DisplayInput(1, name.Index)
+        Assert.True(grid.IsDisplayingInput())
+        Member(Of CtlTextBox)(grid, "m_TxtInput").Text = "bee"
+        grid.InputOK()
+        Assert.Equal("bee/True", completed)
+        Assert.Equal("bee", grid.Rows(1).Cells("colName").Value)
+        grid.ClearSelection()
+        grid.Rows(0).Selected = True
+        grid.RemoveRow()
+        Assert.Equal({"bee", "c"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        Assert.Equal({1, 2}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
+        grid.FindForm().Close()
+    End Sub
+
     ''' <summary>The dialogs take their captions from ModAppCtl.G_LangWK.</summary>
     Private Shared Sub UseDialogLanguage(langID As Integer)
         G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
