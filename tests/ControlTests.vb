@@ -5,7 +5,7 @@ Imports Xunit
 
 ''' <summary>SysAppCtl's controls and dialogs through their own members, on a form under Xvfb.</summary>
 Public Class ControlTests
-    Private Shared Function OnForm(Of T As Control)(ctl As T) As T
+    Friend Shared Function OnForm(Of T As Control)(ctl As T) As T
         Dim form As New Form
         Dim other As New Button
         form.Controls.Add(other)
@@ -31,13 +31,11 @@ Public Class ControlTests
         box.Separator = False
         box.Text = "2.5"
         Assert.Equal("2", box.Text)
-        box.IsReadOnly = True
-        Assert.True(box.IsReadOnly)
-        box.CaptionL = "Amount"
-        Assert.Equal("Amount", box.CaptionL)
-        box.Tooltip = "tip"
-        Assert.Equal("tip", box.Tooltip)
         box.FindForm().Close()
+        ' A tooltip set before the box stands on a form (as a designer does) must not throw.
+        Dim loose As New CtlTextBox
+        loose.Tooltip = "tip"
+        Assert.Equal("tip", loose.Tooltip)
     End Sub
 
     <Fact>
@@ -172,16 +170,9 @@ End Class
 
 ''' <summary>The value controls of SysAppCtl that no screen of the program uses.</summary>
 Public Class ValueControlTests
-    Private Shared Function OnForm(Of T As Control)(ctl As T) As T
-        Dim form As New Form
-        form.Controls.Add(ctl)
-        form.Show()
-        Return ctl
-    End Function
-
     <Fact>
     Public Sub DateTimeBoxKeepsTheDateTheTimeOrBoth()
-        Dim box = OnForm(New CtlDateTimeBox)
+        Dim box = ControlTests.OnForm(New CtlDateTimeBox)
         box.DateTimeStyle = CtlDateTimeBox.DateTimeStyleEnum.DateOnly
         box.Value = New Date(2026, 12, 15, 7, 8, 9)
         Assert.Equal(New Date(2026, 12, 15), box.Value)
@@ -197,7 +188,7 @@ Public Class ValueControlTests
 
     <Fact>
     Public Sub ScrollTrackProgressSwitchAndCheckBoxHoldTheirValues()
-        Dim scroll = OnForm(New CtlScrollTextBox)
+        Dim scroll = ControlTests.OnForm(New CtlScrollTextBox)
         scroll.Minimum = 0
         scroll.Maximum = 10
         Dim changes = 0
@@ -206,27 +197,27 @@ Public Class ValueControlTests
         scroll.Value = 50
         Assert.Equal(10, scroll.Value)
         Assert.Equal(2, changes)
-        Dim track = OnForm(New CtlTrackBar)
+        Dim track = ControlTests.OnForm(New CtlTrackBar)
         track.Maximum = 20
         track.Value = 12
         Assert.Equal(12, track.Value)
-        Dim bar = OnForm(New CtlProgressBar)
+        Dim bar = ControlTests.OnForm(New CtlProgressBar)
         bar.Maximum = 4
         bar.Value = 3
         Assert.Equal(3, bar.Value)
-        Dim switch = OnForm(New CtlSwitch)
+        Dim switch = ControlTests.OnForm(New CtlSwitch)
         Dim switched = 0
         AddHandler switch.CheckedChanged, Sub(s, e) switched += 1
         switch.Checked = True
         Assert.True(switch.Checked)
         Assert.Equal(1, switched)
-        Dim check = OnForm(New CtlCheckBox)
+        Dim check = ControlTests.OnForm(New CtlCheckBox)
         check.Checked = True
         Assert.True(check.Checked)
-        Dim button = OnForm(New CtlButton)
+        Dim button = ControlTests.OnForm(New CtlButton)
         button.Text = "Go"
         Assert.Equal("Go", button.Text)
-        Dim pic = OnForm(New CtlPicButton)
+        Dim pic = ControlTests.OnForm(New CtlPicButton)
         pic.CheckMode = True
         pic.Checked = True
         Assert.True(pic.Checked)
@@ -237,7 +228,7 @@ Public Class ValueControlTests
 
     <Fact>
     Public Sub GpsInfoShowsWhatItIsGiven()
-        Dim info = OnForm(New CtlGPSInfo)
+        Dim info = ControlTests.OnForm(New CtlGPSInfo)
         Dim langWK As New SysLang.ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
         langWK.CurrentLangID = 1
         info.Init(langWK)

@@ -1,4 +1,3 @@
-Imports SysLang
 Imports SysNetwork
 Imports SysNetwork.ModNetwork
 
@@ -21,13 +20,12 @@ Public Class FrmNetworkDebugger
     End Sub
 
     Public Sub SetLang()
-        Dim unit As ClsLangUnit = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmNetworkDebugger")
-        Text = unit.GetUnit("Title").GetText()
+        Text = LangText("Title")
         For Each ctl As Control In {BtnConnect, BtnClose, BtnTcpSend, BtnPing, BtnBind, BtnUdpClose, BtnBroadcast, LblReceived}
-            ctl.Text = unit.GetUnit(ctl.Name).GetText()
+            ctl.Text = LangText(ctl.Name)
         Next
         For Each box As SysAppCtl.CtlBaseWithCaption In {CTxtRemoteIP, CTxtRemotePort, CCboMode, CTxtLocalIP, CTxtLocalPort, CTxtBroadcastPort, CTxtSend}
-            box.CaptionL = unit.GetUnit(box.Name).GetText()
+            box.CaptionL = LangText(box.Name)
         Next
     End Sub
 
