@@ -39,6 +39,20 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub TextBoxUnderTheRestingPointerLetsTheFormRun()
+        ' Its tooltip follows the pointer; shown at the pointer, under Mono it kept raising
+        ' MouseMove, and the form did nothing else.
+        Dim box = OnForm(New CtlTextBox)
+        Dim moves = 0
+        AddHandler Member(Of TextBox)(box, "Txt").MouseMove, Sub() moves += 1
+        Dim target = box.PointToScreen(New Point(box.TextBoxLeft + 10, 5))
+        Process.Start("xdotool", "mousemove " & target.X & " " & target.Y).WaitForExit()
+        WaitFor(Function() False, 1000)
+        Assert.InRange(moves, 1, 10)
+        box.FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub ComboBoxItemsValuesAndSelection()
         Dim combo = OnForm(New CtlComboBox)
         Dim changes = 0

@@ -13,7 +13,7 @@ Public Class FrmNetworkDebuggerTests
         Using form As New UWVMSControls.FrmNetworkDebugger
             form.Init()
             form.Show()
-            Dim received = Member(Of TextBox)(form, "TxtReceived")
+            Dim received = Member(Of CtlTextBox)(form, "CTxtReceived")
             Dim click = Sub(name As String) Member(Of Button)(form, name).PerformClick()
             Member(Of CtlTextBox)(form, "CTxtRemotePort").Text = TcpHostFixture.PORT.ToString
 

@@ -373,11 +373,19 @@ Public Sub New()
     End Sub
 
     Private Sub Txt_MouseHover(sender As Object, e As EventArgs) Handles Txt.MouseHover
-        ToolTip1.Show(Tooltip, Txt)
+        ShowTooltipBelowPointer()
     End Sub
 
     Private Sub Txt_MouseMove(sender As Object, e As MouseEventArgs) Handles Txt.MouseMove
-        ToolTip1.Show(Tooltip, Txt)
+        ShowTooltipBelowPointer()
+    End Sub
+
+    Private Sub ShowTooltipBelowPointer()
+        ' Below the pointer, where Windows puts it. Under Mono a tooltip shown at the pointer lies
+        ' under it: the box loses the pointer, gets it back with another MouseMove, and shows the
+        ' tooltip again, over and over, so the form stops answering.
+        Dim at As Point = Txt.PointToClient(Windows.Forms.Cursor.Position)
+        ToolTip1.Show(Tooltip, Txt, at.X, at.Y + SystemInformation.CursorSize.Height)
     End Sub
 
     Private Sub Txt_ReadOnlyChanged(sender As Object, e As EventArgs) Handles Txt.ReadOnlyChanged

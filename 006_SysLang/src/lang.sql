@@ -211,7 +211,7 @@ INSERT INTO units VALUES (214, 'CTXTBROADCASTPORT', 200);
 INSERT INTO dicts VALUES (0, 214, 'Broadcast port'), (1, 214, '广播端口');
 INSERT INTO units VALUES (215, 'CTXTSEND', 200);
 INSERT INTO dicts VALUES (0, 215, 'Text'), (1, 215, '发送内容');
-INSERT INTO units VALUES (216, 'LBLRECEIVED', 200);
+INSERT INTO units VALUES (216, 'CTXTRECEIVED', 200);
 INSERT INTO dicts VALUES (0, 216, 'Received'), (1, 216, '接收');
 INSERT INTO units VALUES (217, 'CONNECTED', 200);
 INSERT INTO dicts VALUES (0, 217, 'connected'), (1, 217, '已连接');

@@ -34,8 +34,7 @@ Partial Class FrmNetworkDebugger
         Me.CTxtBroadcastPort = New SysAppCtl.CtlTextBox()
         Me.BtnBroadcast = New System.Windows.Forms.Button()
         Me.CTxtSend = New SysAppCtl.CtlTextBox()
-        Me.LblReceived = New System.Windows.Forms.Label()
-        Me.TxtReceived = New System.Windows.Forms.TextBox()
+        Me.CTxtReceived = New SysAppCtl.CtlTextBox()
         Me.GbTcp.SuspendLayout()
         Me.GbUdp.SuspendLayout()
         Me.SuspendLayout()
@@ -135,19 +134,15 @@ Partial Class FrmNetworkDebugger
         Me.CTxtSend.Name = "CTxtSend"
         Me.CTxtSend.Size = New System.Drawing.Size(768, 24)
         '
-        'LblReceived, TxtReceived (a plain TextBox: under Mono a multiline CtlTextBox of this
-        'height takes many seconds over its first layout)
+        'CTxtReceived
         '
-        Me.LblReceived.Location = New System.Drawing.Point(8, 208)
-        Me.LblReceived.Name = "LblReceived"
-        Me.LblReceived.Size = New System.Drawing.Size(768, 18)
-        Me.LblReceived.Text = "接收"
-        Me.TxtReceived.Location = New System.Drawing.Point(8, 228)
-        Me.TxtReceived.Multiline = True
-        Me.TxtReceived.Name = "TxtReceived"
-        Me.TxtReceived.ReadOnly = True
-        Me.TxtReceived.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.TxtReceived.Size = New System.Drawing.Size(768, 280)
+        Me.CTxtReceived.CaptionL = "接收"
+        Me.CTxtReceived.IsReadOnly = True
+        Me.CTxtReceived.Location = New System.Drawing.Point(8, 208)
+        Me.CTxtReceived.Multiline = True
+        Me.CTxtReceived.Name = "CTxtReceived"
+        Me.CTxtReceived.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.CTxtReceived.Size = New System.Drawing.Size(768, 300)
         '
         'FrmNetworkDebugger
         '
@@ -155,8 +150,7 @@ Partial Class FrmNetworkDebugger
         Me.Controls.Add(Me.GbTcp)
         Me.Controls.Add(Me.GbUdp)
         Me.Controls.Add(Me.CTxtSend)
-        Me.Controls.Add(Me.LblReceived)
-        Me.Controls.Add(Me.TxtReceived)
+        Me.Controls.Add(Me.CTxtReceived)
         Me.Name = "FrmNetworkDebugger"
         Me.Text = "网络调试"
         Me.GbTcp.ResumeLayout(False)
@@ -181,6 +175,5 @@ Partial Class FrmNetworkDebugger
     Friend WithEvents CTxtBroadcastPort As SysAppCtl.CtlTextBox
     Friend WithEvents BtnBroadcast As System.Windows.Forms.Button
     Friend WithEvents CTxtSend As SysAppCtl.CtlTextBox
-    Friend WithEvents LblReceived As System.Windows.Forms.Label
-    Friend WithEvents TxtReceived As System.Windows.Forms.TextBox
+    Friend WithEvents CTxtReceived As SysAppCtl.CtlTextBox
 End Class

@@ -3,7 +3,7 @@ Imports SysNetwork.ModNetwork
 
 ''' <summary>
 ''' The program's screen for SysNetwork: a TCP client (Normal or Custom mode), UDP bind, broadcast
-''' and receive, and a ping. Everything received, and every error, goes to TxtReceived.
+''' and receive, and a ping. Everything received, and every error, goes to CTxtReceived.
 ''' </summary>
 Public Class FrmNetworkDebugger
 
@@ -21,10 +21,10 @@ Public Class FrmNetworkDebugger
 
     Public Sub SetLang()
         Text = LangText("Title")
-        For Each ctl As Control In {BtnConnect, BtnClose, BtnTcpSend, BtnPing, BtnBind, BtnUdpClose, BtnBroadcast, LblReceived}
+        For Each ctl As Control In {BtnConnect, BtnClose, BtnTcpSend, BtnPing, BtnBind, BtnUdpClose, BtnBroadcast}
             ctl.Text = LangText(ctl.Name)
         Next
-        For Each box As SysAppCtl.CtlBaseWithCaption In {CTxtRemoteIP, CTxtRemotePort, CCboMode, CTxtLocalIP, CTxtLocalPort, CTxtBroadcastPort, CTxtSend}
+        For Each box As SysAppCtl.CtlBaseWithCaption In {CTxtRemoteIP, CTxtRemotePort, CCboMode, CTxtLocalIP, CTxtLocalPort, CTxtBroadcastPort, CTxtSend, CTxtReceived}
             box.CaptionL = LangText(box.Name)
         Next
     End Sub
@@ -37,7 +37,7 @@ Public Class FrmNetworkDebugger
         If InvokeRequired Then
             Invoke(New AddLineDelegate(AddressOf AddLine), line)
         Else
-            TxtReceived.AppendText(line & vbCrLf)
+            CTxtReceived.Text &= line & vbCrLf
         End If
     End Sub
 
