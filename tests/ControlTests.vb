@@ -39,6 +39,26 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub TextBoxTakesFromTheKeyboardOnlyWhatItsFormatAllows()
+        Dim box = OnForm(New CtlTextBox With {.TextFormat = TextFormatEnum.Currency, .Separator = True})
+        Dim type = Sub(keys As String)
+                       box.Text = ""
+                       box.Focus()
+                       Dim at = box.PointToScreen(New Point(box.TextBoxLeft + 10, 5))
+                       Process.Start("xdotool", "mousemove " & at.X & " " & at.Y & " type --delay 30 -- " & keys).WaitForExit()
+                       WaitFor(Function() False, 300)
+                       box.FindForm().Controls(0).Focus()
+                   End Sub
+        ' A minus only first, one decimal point, no letters; leaving the box formats it.
+        type("-1234a.5.6-")
+        Assert.Equal("-1,234.56", box.Text)
+        box.IsReadOnly = True
+        type("7")
+        Assert.Equal("0.00", box.Text)
+        box.FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub TextBoxUnderTheRestingPointerLetsTheFormRun()
         ' Its tooltip follows the pointer; shown at the pointer, under Mono it kept raising
         ' MouseMove, and the form did nothing else.
@@ -103,6 +123,24 @@ Public Class ControlTests
     End Sub
 
     <Fact>
+    Public Sub GridPaintsTheSelectedRowWithItsTextOnTheSelectionColour()
+        Dim grid = OnForm(New CtlDataGridViewEx)
+        grid.AddColumn("colName", "Name")
+        grid.AddNewRow().Cells("colName").Value = "a"
+        grid.AddNewRow().Cells("colName").Value = "selected"
+        grid.ClearSelection()
+        grid.Rows(1).Selected = True
+        Dim cell = grid.GetCellDisplayRectangle(0, 1, False)
+        Dim shot As New Bitmap(grid.Width, grid.Height)
+        grid.DrawToBitmap(shot, New Rectangle(Point.Empty, grid.Size))
+        Dim colours = From x In Enumerable.Range(cell.Left + 1, cell.Width - 2), y In Enumerable.Range(cell.Top + 1, cell.Height - 2)
+                      Select shot.GetPixel(x, y).ToArgb()
+        Dim highlight = colours.Count(Function(c) c = SystemColors.Highlight.ToArgb())
+        Assert.True(highlight > colours.Count() / 2 AndAlso highlight < colours.Count(), highlight & " of " & colours.Count())
+        grid.FindForm().Close()
+    End Sub
+
+    <Fact>
     Public Sub GridEditorWritesTheCellOnInputOkAndRemoveRowRenumbers()
         Dim grid = OnForm(New CtlDataGridViewEx)
         grid.AllowDisplayInput = True
@@ -128,6 +166,58 @@ Public Class ControlTests
         grid.RemoveRow()
         Assert.Equal({"bee", "c"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
         Assert.Equal({1, 2}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
+        grid.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub GridComboCheckAndDateEditorsWriteTheirCells()
+        Dim grid = OnForm(New CtlDataGridViewEx)
+        grid.AllowDisplayInput = True
+        Dim kinds As New DataTable
+        kinds.Columns.Add("TEXT")
+        kinds.Columns.Add("VALUE")
+        kinds.Rows.Add("Apple", "A")
+        kinds.Rows.Add("Banana", "B")
+        Dim kind = grid.AddColumn("colKind", "Kind")
+        kind.SetColumnProperty(DataGridViewColumnEx.InputModeEnum.ComboBox, TextFormatEnum.Text, HorizontalAlignment.Left, True, True)
+        kind.DataTable = kinds
+        grid.AddColumn("colOn", "On").SetColumnProperty(DataGridViewColumnEx.InputModeEnum.CheckBox, TextFormatEnum.Text, HorizontalAlignment.Center, True, True)
+        grid.AddColumn("colDay", "Day").SetColumnProperty(DataGridViewColumnEx.InputModeEnum.DateBox, TextFormatEnum.Text, HorizontalAlignment.Left, True, True)
+        Dim row = grid.AddNewRow()
+        Dim completed As String = Nothing
+        AddHandler grid.CellInputCompleted, Sub(cell, cancelled, changed) completed = cell.Value & "/" & cell.Tag & "/" & cancelled & "/" & changed
+
+        ' The list opens on its first item, which the cell takes; a pick commits and closes it.
+        grid.DisplayInput(0, 0)
+        Assert.Equal("Apple", row.Cells(0).Value)
+        Member(Of CtlComboBox)(grid, "m_CboInput").SelectedValue = "B"
+        Assert.Equal("Banana/B/False/True", completed)
+        ' A value written from code is looked up in the table.
+        row.Cells(0).Value = "A"
+        Assert.Equal("Apple", row.Cells(0).Value)
+
+        ' 1 shows as checked; the check box writes the glyph and "1" or "0".
+        row.Cells(1).Value = 1
+        Assert.Equal("☑", row.Cells(1).Value)
+        grid.DisplayInput(0, 1)
+        Dim check = Member(Of CheckBox)(grid, "m_ChkInput")
+        Assert.True(check.Checked)
+        check.Checked = False
+        Assert.Equal("☐/0", row.Cells(1).Value & "/" & row.Cells(1).Tag)
+        grid.InputOK()
+
+        ' The date is written as it changes; OK reports the change, Cancel puts the old one back.
+        row.Cells(2).Value = "2026/12/01"
+        grid.DisplayInput(0, 2)
+        Dim day = Member(Of CtlDateTimeBox)(grid, "m_DtDateInput")
+        Assert.Equal(#12/1/2026#, day.Value)
+        day.Value = #12/24/2026#
+        grid.InputOK()
+        Assert.Equal("2026/12/24/" & CStr(#12/24/2026#) & "/False/True", completed)
+        grid.DisplayInput(0, 2)
+        day.Value = #1/2/2027#
+        Member(Of Button)(grid, "m_BtnCancel").PerformClick()
+        Assert.Equal("2026/12/24", row.Cells(2).Value)
         grid.FindForm().Close()
     End Sub
 

@@ -46,7 +46,10 @@ Public Class FrmGPSTests
             Dim first = info.NSTime
             Assert.True(WaitFor(Function() info.NSTime > first, 5000))
             Assert.True(WaitFor(Function() info.SysTime > systemTime, 3000))
+            ' Stop waits for the read in progress, which the module ends within a second.
+            Dim stopping = Stopwatch.StartNew()
             Member(Of Button)(form, "BtnStop").PerformClick()
+            Assert.InRange(stopping.ElapsedMilliseconds, 0, 2500)
             Assert.True(Member(Of Button)(form, "BtnStart").Enabled)
             Member(Of Button)(form, "BtnStart").PerformClick()
             Dim restarted = info.NSTime

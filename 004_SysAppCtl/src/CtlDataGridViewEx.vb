@@ -132,10 +132,11 @@ Public Class CtlDataGridViewEx
 #Region "DisplayInput"
     Private Sub CtlDataGridViewEx_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles Me.CellPainting
         ' Handled = True replaces the default painting with background and content only. Cell
-        ' borders and the focus rectangle are not drawn.
+        ' borders and the focus rectangle are not drawn. The parts are named rather than painted
+        ' through PaintBackground(bounds, True) and PaintContent: under Mono that pair leaves a
+        ' selected row white, with its text in the white selection colour.
         e.Handled = True
-        e.PaintBackground(e.CellBounds, True)
-        e.PaintContent(e.CellBounds)
+        e.Paint(e.CellBounds, DataGridViewPaintParts.Background Or DataGridViewPaintParts.SelectionBackground Or DataGridViewPaintParts.ContentBackground Or DataGridViewPaintParts.ContentForeground)
     End Sub
     Private Sub CtlDataGridViewEx_CellMouseClick(ByVal sender As Object, ByVal e As DataGridViewCellMouseEventArgs) Handles Me.CellMouseClick
         DisplayInput(e.RowIndex, e.ColumnIndex)

@@ -86,6 +86,9 @@ Public Class FrmGPS
             If String.IsNullOrEmpty(ss) = False Then
                 m_GPS.ParseGPSInfo(ss)
             End If
+            ' A stop asked for during the read ends the loop here; RunWorkerCompleted would
+            ' otherwise start the next read before GPSStop's next CancelAsync.
+            e.Cancel = m_bw.CancellationPending
         Else
             ' A closed or missing port ends the loop by marking the run cancelled.
             m_bw.CancelAsync()
