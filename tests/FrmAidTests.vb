@@ -171,7 +171,7 @@ Public Class FrmAidTests
         Assert.True(WaitFor(Function() Member(Of Label)(m_Aid, "LblUpgrade").Text = "Upgrade succeeded"))
         Assert.True(Member(Of Button)(m_Aid, "BtnUpgrade").Enabled)
         Dim bar = Member(Of CtlProgressBar)(m_Aid, "CPbUpgrade")
-        Assert.Equal(4, bar.Maximum)
-        Assert.Equal(4, bar.Value)
+        Assert.Equal(100, bar.Value)
+        Assert.Equal("Progress", bar.CaptionL)
     End Sub
 End Class

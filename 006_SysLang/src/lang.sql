@@ -180,6 +180,8 @@ INSERT INTO units VALUES (169, 'BTNSETUP', 160);
 INSERT INTO dicts VALUES (0, 169, 'Set up'), (1, 169, '设置');
 INSERT INTO units VALUES (170, 'BTNUPGRADE', 160);
 INSERT INTO dicts VALUES (0, 170, 'Upgrade'), (1, 170, '升级');
+INSERT INTO units VALUES (171, 'CPBUPGRADE', 160);
+INSERT INTO dicts VALUES (0, 171, 'Progress'), (1, 171, '进度');
 INSERT INTO units VALUES (200, 'FRMNETWORKDEBUGGER', 40);
 INSERT INTO units VALUES (201, 'TITLE', 200);
 INSERT INTO dicts VALUES (0, 201, 'Network debugger'), (1, 201, '网络调试');

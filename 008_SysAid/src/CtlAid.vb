@@ -44,6 +44,7 @@ Public Class CtlAid
         For Each box As SysAppCtl.CtlTextBox In {CTxtMAC, CTxtIP, CTxtVersion, CTxtName, CTxtBrightness, CTxtFlashPeriod, CTxtFirmware}
             box.CaptionL = unit.GetUnit(box.Name).GetText()
         Next
+        CPbUpgrade.CaptionL = unit.GetUnit(CPbUpgrade.Name).GetText()
         For Each btn As Button In {BtnInfo, BtnSetUp, BtnUpgrade}
             btn.Text = unit.GetUnit(btn.Name).GetText()
         Next
@@ -87,8 +88,7 @@ Public Class CtlAid
     End Sub
 
     Public Sub SetUpgradeProgress(ByVal mac As String, ByVal ip As String, ByVal total As Integer, ByVal progress As Integer, ByVal msg As String)
-        CPbUpgrade.Maximum = total
-        CPbUpgrade.Value = progress
+        CPbUpgrade.Value = progress * 100 \ total
         LblUpgrade.Text = msg
     End Sub
 
