@@ -5,9 +5,9 @@
 # are the tests' folder. Arguments go to the runner (for example -method "*Search*").
 set -eo pipefail
 cd "$(dirname "$0")"
-if [ "$(id -u)" = 0 ] && ! { command -v mono && command -v xvfb-run && command -v sqlite3 && command -v socat && command -v unshare && command -v ip && command -v xdotool && command -v gcc; } >/dev/null; then
+if [ "$(id -u)" = 0 ] && ! { command -v mono && command -v xvfb-run && command -v sqlite3 && command -v socat && command -v unshare && command -v ip && command -v xdotool && command -v gcc && [ -e /usr/share/fonts/truetype/wqy/wqy-zenhei.ttc ]; } >/dev/null; then
   apt-get update -qq
-  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb xauth xdotool sqlite3 libsqlite3-0 socat iproute2 gcc >/dev/null
+  DEBIAN_FRONTEND=noninteractive apt-get install -y -qq mono-complete xvfb xauth xdotool sqlite3 libsqlite3-0 socat iproute2 gcc fonts-wqy-zenhei >/dev/null
 fi
 dotnet build UWVMSControls.slnx -nologo -v q
 gcc -shared -fPIC -O2 -o stubs/GpsModule/bin/Debug/libptymodem.so stubs/GpsModule/ptymodem.c -ldl

@@ -21,7 +21,8 @@ Module ControlsExample
         Dim top = 8
         For Each ctl In controls
             ctl.Location = New Point(8, top)
-            ctl.Width = 400
+            ' CtlPicButton makes itself as high as it is wide, so it keeps its own small size.
+            If Not TypeOf ctl Is CtlPicButton Then ctl.Width = 400
             form.Controls.Add(ctl)
             top += ctl.Height + 8
         Next

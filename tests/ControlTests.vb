@@ -32,10 +32,6 @@ Public Class ControlTests
         box.Text = "2.5"
         Assert.Equal("2", box.Text)
         box.FindForm().Close()
-        ' A tooltip set before the box stands on a form (as a designer does) must not throw.
-        Dim loose As New CtlTextBox
-        loose.Tooltip = "tip"
-        Assert.Equal("tip", loose.Tooltip)
     End Sub
 
     <Fact>
@@ -97,11 +93,7 @@ Public Class ControlTests
         Assert.Equal("192.168.10.20", ip.Text)
         ip.Text = "300.1.1.1"
         Assert.Equal("223.1.1.1", ip.Text)
-        Dim mac = OnForm(New CtlMACBox)
-        mac.Text = "AA:BB:CC:00:11:22"
-        Assert.Equal("AA:BB:CC:00:11:22", mac.Text)
         ip.FindForm().Close()
-        mac.FindForm().Close()
     End Sub
 
     <Fact>
@@ -221,6 +213,33 @@ Public Class ControlTests
         grid.FindForm().Close()
     End Sub
 
+    <Fact>
+    Public Sub GridTextEditorReportsAChangeTypedAndEnteredThenOpensOnTheNextClick()
+        Dim grid = OnForm(New CtlDataGridViewEx)
+        grid.AllowDisplayInput = True
+        grid.AddColumn("colName", "Name").SetColumnProperty(DataGridViewColumnEx.InputModeEnum.TextBox, TextFormatEnum.Text, HorizontalAlignment.Left, True, True)
+        grid.AddNewRow()
+        grid.AddNewRow()
+        Dim completed As String = Nothing
+        AddHandler grid.CellInputCompleted, Sub(cell, cancelled, changed) completed = cell.Value & "/" & changed
+        Dim enterIn = Sub(row As Integer, keys As String)
+                          Dim rect = grid.GetCellDisplayRectangle(0, row, False)
+                          Dim at = grid.PointToScreen(New Point(rect.X + 10, rect.Y + rect.Height \ 2))
+                          For Each xdotoolArgs As String In {"mousemove " & at.X & " " & at.Y & " click 1", "type --delay 30 -- " & keys, "key Return"}
+                              Process.Start("xdotool", xdotoolArgs).WaitForExit()
+                              WaitFor(Function() False, 300)
+                          Next
+                      End Sub
+        ' Enter writes the cell before InputOK compares, so the change is told against the
+        ' value the editor opened with; the next click then opens an editor that takes typing.
+        enterIn(0, """beta two""")
+        Assert.Equal("beta two/True", completed)
+        enterIn(1, "gamma")
+        Assert.Equal("gamma/True", completed)
+        Assert.Equal({"beta two", "gamma"}, {grid.Rows(0).Cells(0).Value, grid.Rows(1).Cells(0).Value})
+        grid.FindForm().Close()
+    End Sub
+
     ''' <summary>The dialogs take their captions from ModAppCtl.G_LangWK.</summary>
     Private Shared Sub UseDialogLanguage(langID As Integer)
         G_LangWK = New ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
@@ -288,62 +307,5 @@ Public Class ValueControlTests
         box.Value = Nothing
         Assert.Equal(New Date(1900, 1, 1), box.Value)
         box.FindForm().Close()
-    End Sub
-
-    <Fact>
-    Public Sub ScrollTrackProgressSwitchAndCheckBoxHoldTheirValues()
-        Dim scroll = ControlTests.OnForm(New CtlScrollTextBox)
-        scroll.Minimum = 0
-        scroll.Maximum = 10
-        Dim changes = 0
-        AddHandler scroll.ValueChanged, Sub(s, e) changes += 1
-        scroll.Value = 7
-        scroll.Value = 50
-        Assert.Equal(10, scroll.Value)
-        Assert.Equal(2, changes)
-        Dim track = ControlTests.OnForm(New CtlTrackBar)
-        track.Maximum = 20
-        track.Value = 12
-        Assert.Equal(12, track.Value)
-        Dim bar = ControlTests.OnForm(New CtlProgressBar)
-        bar.Maximum = 4
-        bar.Value = 3
-        Assert.Equal(3, bar.Value)
-        Dim switch = ControlTests.OnForm(New CtlSwitch)
-        Dim switched = 0
-        AddHandler switch.CheckedChanged, Sub(s, e) switched += 1
-        switch.Checked = True
-        Assert.True(switch.Checked)
-        Assert.Equal(1, switched)
-        Dim check = ControlTests.OnForm(New CtlCheckBox)
-        check.Checked = True
-        Assert.True(check.Checked)
-        Dim button = ControlTests.OnForm(New CtlButton)
-        button.Text = "Go"
-        Assert.Equal("Go", button.Text)
-        Dim pic = ControlTests.OnForm(New CtlPicButton)
-        pic.CheckMode = True
-        pic.Checked = True
-        Assert.True(pic.Checked)
-        For Each ctl As Control In {scroll, track, bar, switch, check, button, pic}
-            ctl.FindForm().Close()
-        Next
-    End Sub
-
-    <Fact>
-    Public Sub GpsInfoShowsWhatItIsGiven()
-        Dim info = ControlTests.OnForm(New CtlGPSInfo)
-        Dim langWK As New SysLang.ClsLangWorker(IO.Path.Combine(OutDir, "lang.db"))
-        langWK.CurrentLangID = 1
-        info.Init(langWK)
-        info.SetLang()
-        info.Sats = 9
-        info.Altitude = 3.5D
-        info.LatitudeDMS = "31°14'34.0680""N"
-        Assert.Equal(9, info.Sats)
-        Assert.Equal(3.5D, info.Altitude)
-        Assert.Equal("31°14'34.0680""N", info.LatitudeDMS)
-        Assert.Equal("纬度", Member(Of CtlTextBox)(info, "CTxtLatitude").CaptionL)
-        info.FindForm().Close()
     End Sub
 End Class

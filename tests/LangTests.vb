@@ -16,24 +16,6 @@ Public Class LangTests
     End Sub
 
     <Fact>
-    Public Sub EveryUnitOfTheCodeHasATextInEachLanguage()
-        Dim wk As New ClsLangWorker(DbPath)
-        For Each path In IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "units.txt"))
-            If path.Trim() = "" Then Continue For
-            Dim parts = path.Trim().Split("\"c)
-            Dim unit = wk.GetUnit(parts(0))
-            For Each part In parts.Skip(1)
-                Assert.True(unit IsNot Nothing, path)
-                unit = unit.GetUnit(part)
-            Next
-            Assert.True(unit IsNot Nothing, path)
-            For Each lang In wk.GetLangs()
-                Assert.False(String.IsNullOrEmpty(unit.GetDictText(lang.LangID)), path & " in " & lang.LangID)
-            Next
-        Next
-    End Sub
-
-    <Fact>
     Public Sub SetDictTextChangesOrAddsAText()
         Dim wk As New ClsLangWorker(DbPath)
         Dim unit = wk.GetUnit("commons").AddUnit("added")

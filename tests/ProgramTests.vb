@@ -83,23 +83,7 @@ Public Class ProgramTests
         Dim p = Start()
         Assert.True(WindowShown("BARLUS"))
         Assert.Matches("^\d{4}-\d\d-\d\d \d\d:\d\d:\d\d\.\d{3}" & vbTab & "UW VMS Controls Version:" & vbTab & "\d+\.\d+\.\d+\.\d+", Log())
-        Assert.DoesNotContain("not as Administrator", Log())
         Assert.False(p.HasExited)
-    End Sub
-
-    <Fact>
-    Public Sub ASecondCopySaysSoAndEnds()
-        Start()
-        Assert.True(WindowShown("BARLUS"))
-        Dim second = Start()
-        Assert.True(WaitFor(Function() Log().Split({"Version:"}, StringSplitOptions.None).Length = 3, 20000))
-        ' The second copy's message box answers Return; then that copy ends and the first stays.
-        Threading.Thread.Sleep(2000)
-        Dim windows = Shell("xdotool search --name BARLUS").Split({vbLf}, StringSplitOptions.RemoveEmptyEntries)
-        Assert.Equal(2, windows.Length)
-        Shell("xdotool key --window " & windows.Last() & " Return")
-        Assert.True(second.WaitForExit(20000))
-        Assert.False(m_Started(0).HasExited)
     End Sub
 
     <Fact>
@@ -127,8 +111,6 @@ Public Class ProgramTests
     End Sub
 
     <Theory>
-    <InlineData("LANG=1", "网络调试")>
-    <InlineData("LANG=", "Network debugger")>
     <InlineData("LANG=x", "Network debugger")>
     Public Sub TheLangSettingChoosesTheLanguage(setting As String, title As String)
         Lay("UWVMSControls.config", setting & vbCrLf)

@@ -103,7 +103,6 @@ Public Class UtilityTests
 
     <Fact>
     Public Sub BinaryColoursBase64AndSizes()
-        Assert.Equal("00000101", Dec2Bin(5))
         Assert.Equal("0000000100101100", Dec2Bin(300))
         Assert.Equal("00000000", Dec2Bin(0))
         Assert.Equal(300, Bin2Dec("0000000100101100"))

@@ -179,7 +179,9 @@ Public Class CtlDataGridViewEx
                 Select Case eco.InputMode
                     Case DataGridViewColumnEx.InputModeEnum.TextBox
                         ' Detached so that moving and focusing the text editor below does not
-                        ' start the commit timer.
+                        ' start the commit timer. m_TxtInput_VisibleChanged attaches it again, once:
+                        ' attached twice, one handler outlived InputOK's RemoveHandler and an Enter
+                        ' commit left the timer running.
                         RemoveHandler m_TxtInput.LostFocus, AddressOf m_TxtInput_LostFocus
                         m_TxtInput.Tag = cell
                         Select Case eco.TextAlignment
@@ -208,7 +210,6 @@ Public Class CtlDataGridViewEx
                         End If
                         m_TxtInput.Visible = True
                         m_TxtInput.Focus()
-                        AddHandler m_TxtInput.LostFocus, AddressOf m_TxtInput_LostFocus
                     Case DataGridViewColumnEx.InputModeEnum.ComboBox
                         ' The list is refilled from the column's table on every open.
                         m_CboInput.FillData(eco.DataTable, eco.TextField, eco.ValueField)
@@ -904,7 +905,7 @@ Public Class CtlDataGridViewEx
         Dim cell As DataGridViewCell = m_BtnOK.Tag
         If cell IsNot Nothing Then
             '2.確定不是與原值一樣
-            If m_TxtInput.Visible AndAlso m_TxtInput.Text = cell.Value Then
+            If m_TxtInput.Visible AndAlso m_TxtInput.Text = m_InputCellOrigValue Then
                 isCellValueChanged = False
             ElseIf m_CboInput.Visible AndAlso m_CboInput.SelectedValue = CType(cell.Tag, String) Then
                 isCellValueChanged = False

@@ -78,7 +78,6 @@ Module TcpHost
                 Exit Do
             End If
             Dim rest As Byte() = ReadExactly(client, PACKET - 18)
-            Dim total As Integer = Convert.ToInt32(Encoding.UTF8.GetString(rest, 0, 6), 16)
             Dim endOffset As Integer = Convert.ToInt32(Encoding.UTF8.GetString(rest, 6, 6), 16)
             received.AddRange(rest.Skip(12).Take(endOffset - received.Count))
         Loop
