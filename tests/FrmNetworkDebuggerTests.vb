@@ -14,6 +14,8 @@ Public Class FrmNetworkDebuggerTests
             form.Init()
             form.Show()
             Dim received = Member(Of CtlTextBox)(form, "CTxtReceived")
+            ' The log stands several lines high, not one.
+            Assert.True(received.Height > 3 * Member(Of CtlTextBox)(form, "CTxtSend").Height, "log height " & received.Height)
             Dim click = Sub(name As String) Member(Of Button)(form, name).PerformClick()
             Member(Of CtlTextBox)(form, "CTxtRemotePort").Text = TcpHostFixture.PORT.ToString
 

@@ -136,13 +136,13 @@ Partial Class FrmNetworkDebugger
         '
         'CTxtReceived
         '
-        Me.CTxtReceived.Location = New System.Drawing.Point(8, 208)
-        Me.CTxtReceived.Name = "CTxtReceived"
-        Me.CTxtReceived.Size = New System.Drawing.Size(768, 300)
         Me.CTxtReceived.CaptionL = "接收"
-        Me.CTxtReceived.Multiline = True
         Me.CTxtReceived.IsReadOnly = True
+        Me.CTxtReceived.Location = New System.Drawing.Point(8, 208)
+        Me.CTxtReceived.Multiline = True
+        Me.CTxtReceived.Name = "CTxtReceived"
         Me.CTxtReceived.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.CTxtReceived.Size = New System.Drawing.Size(768, 300)
         '
         'FrmNetworkDebugger
         '
