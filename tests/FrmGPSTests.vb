@@ -39,8 +39,8 @@ Public Class FrmGPSTests
             Dim systemTime = info.SysTime
             Member(Of Button)(form, "BtnStart").PerformClick()
             Assert.True(WaitFor(Function() info.Sats = 7, 8000))
-            Assert.Equal(ClsUtilityDMS(3114.5678) & "N", info.LatitudeDMS)
-            Assert.Equal(ClsUtilityDMS(12128.1234) & "E", info.LongitudeDMS)
+            Assert.Equal(SysUtility.ClsUtility.ConvertToDMS(3114.5678) & "N", info.LatitudeDMS)
+            Assert.Equal(SysUtility.ClsUtility.ConvertToDMS(12128.1234) & "E", info.LongitudeDMS)
             Assert.Equal(12.5D, info.Altitude)
             Assert.InRange((Date.UtcNow - info.NSTime).TotalSeconds, -1, 5)
             Dim first = info.NSTime
@@ -57,8 +57,4 @@ Public Class FrmGPSTests
             Member(Of Button)(form, "BtnStop").PerformClick()
         End Using
     End Sub
-
-    Private Shared Function ClsUtilityDMS(value As Double) As String
-        Return SysUtility.ClsUtility.ConvertToDMS(value)
-    End Function
 End Class

@@ -46,9 +46,7 @@ Public Module FormHelpers
     Public Function ReadConfig(ByVal key As String) As String
         Return SysUtility.modUtility.GetConfigValue(key)
     End Function
-End Module
 
-Public Module ProgramFormHelpers
     ''' <summary>
     ''' As under Application.Run: workers report on the window's thread (not to the test's own
     ''' context), and the program's G_LangWK reads English.
