@@ -47,11 +47,11 @@ Public Class UtilityTests
         Dim file = IO.Path.Combine(m_Dir, "settings.xml")
         Dim xml As New clsXML
         xml.CreateXML(file, "root")
-        Assert.True(xml.SaveXML(file, "<root><group><port>1</port><name>a</name></group></root>"))
+        Assert.True(xml.SaveXML(file, "<root><!--ports--><group><!--first--><port>1</port><name>a</name></group></root>"))
         Assert.False(xml.SaveXML(file, "<root><unclosed></root>"))
         xml.AlterXML(file, "root", {"port", "name"}, {"2", "b"})
         Dim text = xml.LoadXML(file)
-        Assert.Equal("<root><group><port>2</port><name>b</name></group></root>", text)
+        Assert.Equal("<root><!--ports--><group><!--first--><port>2</port><name>b</name></group></root>", text)
         Dim doc As New Xml.XmlDocument
         doc.LoadXml(text)
         Dim found As Boolean
@@ -140,10 +140,13 @@ Public Class UtilityTests
         Console.SetOut(out)
         Try
             ExecuteCommand("seq", "1 30000")
+            ' Errors beyond a pipe's buffer, read while the output is still open.
+            Assert.True(Task.Run(Sub() ExecuteCommand("sh", "-c ""seq 1 30000 >&2; echo done""")).Wait(20000), "command still running")
         Finally
             Console.SetOut(before)
         End Try
         Assert.Contains(vbLf & "30000" & vbLf, out.ToString())
+        Assert.Contains("done" & vbLf & vbLf & "错误:", out.ToString())
     End Sub
 
     <Fact>

@@ -11,7 +11,7 @@ Public Class ClsUtility
 
 #Region "  Memory Copy Function "
 
-    <DllImport("kernel32.dll", EntryPoint:="CopyMemory", SetLastError:=True)>
+    <DllImport("kernel32.dll", EntryPoint:="RtlMoveMemory", SetLastError:=True)>
     Public Shared Function CopyMemory(ByVal dest As IntPtr, ByVal src As IntPtr, ByVal count As UInt32) As Boolean
     End Function
 
@@ -486,6 +486,7 @@ Public Class ClsUtility
         watch.Start()
         Dim ramCounter As PerformanceCounter = New PerformanceCounter("Memory", "Available MBytes")
         Dim availableRam As Single = ramCounter.NextValue()
+        ramCounter.Dispose()
 
         ' The counter reports megabytes while memorySize is in bytes. For example, 536870912 bytes
         ' is 512 MB, and the result is True only if strictly more than that is free.

@@ -52,10 +52,10 @@ Public Class clsXML
         If My.Computer.FileSystem.FileExists(xmlFileName) Then
             Dim doc As New XmlDocument()
             doc.Load(xmlFileName)
-            Dim xmlDocNodes As XmlNodeList = doc.SelectSingleNode(rootName).ChildNodes
+            Dim xmlDocNodes As XmlNodeList = doc.SelectSingleNode(rootName).SelectNodes("*")
             For Each xmlDocNode As XmlNode In xmlDocNodes
                 Dim xmlDocElement As XmlElement = CType(xmlDocNode, XmlElement)
-                Dim nodes As XmlNodeList = xmlDocElement.ChildNodes
+                Dim nodes As XmlNodeList = xmlDocElement.SelectNodes("*")
                 For Each node As XmlNode In nodes
                     Dim xmlElement As XmlElement = CType(node, XmlElement)
                     For ii As Integer = 0 To elementNameArry.Length - 1

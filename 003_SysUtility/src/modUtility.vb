@@ -28,7 +28,7 @@ Public Module modUtility
     End Structure
 
     Public Declare Ansi Function GetDiskFreeSpaceEx Lib "kernel32.dll" Alias "GetDiskFreeSpaceExA" (
-                                   ByRef lpRootPathName As String,
+                                   ByVal lpRootPathName As String,
                                    ByRef lpFreeBytesAvailableToCaller As Long,
                                    ByRef lpTotalNumberOfBytes As Long,
                                    ByRef lpTotalNumberOfFreeBytes As Long) _
@@ -36,7 +36,7 @@ Public Module modUtility
 
     Public Declare Ansi Function StrFormatByteSize64 Lib "shlwapi.dll" Alias "StrFormatByteSize64A" (
                                    qdw As Long,
-                                   ByRef szBuf As String,
+                                   ByVal szBuf As String,
                                    uiBufSize As Integer) _
                                    As Boolean
     ''' <summary>
@@ -115,8 +115,8 @@ Public Module modUtility
         ' 设置目录的访问权限
         Dim directorySecurity As DirectorySecurity = directoryInfo.GetAccessControl()
 
-        ' 添加访问规则（给予 Users 组完全控制权限）
-        directorySecurity.AddAccessRule(New FileSystemAccessRule("Users", FileSystemRights.FullControl, AccessControlType.Allow))
+        ' 添加访问规则（给予运行本程序的账户完全控制权限）
+        directorySecurity.AddAccessRule(New FileSystemAccessRule(Security.Principal.WindowsIdentity.GetCurrent().Name, FileSystemRights.FullControl, AccessControlType.Allow))
 
         ' 应用访问规则
         directoryInfo.SetAccessControl(directorySecurity)
@@ -351,9 +351,10 @@ Public Module modUtility
             process.StartInfo = startInfo
             process.Start()
 
-            ' 获取命令执行的输出 (read before waiting: a full pipe would otherwise stop the command)
+            ' 获取命令执行的输出 (both streams read before waiting: a full pipe would otherwise stop the command)
+            Dim errorRead As Task(Of String) = process.StandardError.ReadToEndAsync()
             Dim output As String = process.StandardOutput.ReadToEnd()
-            Dim errorOutput As String = process.StandardError.ReadToEnd()
+            Dim errorOutput As String = errorRead.Result
 
             ' 等待进程执行完毕
             process.WaitForExit()
