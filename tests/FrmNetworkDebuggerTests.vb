@@ -48,7 +48,18 @@ Public Class FrmNetworkDebuggerTests
                 back.Send(Text.Encoding.UTF8.GetBytes("answer"), 6, "127.0.0.1", 9001)
             End Using
             Assert.True(WaitFor(Function() received.Text.Contains("UDP < answer")))
+            ' A datagram still waiting for the screen when UDP is closed: it is the last event.
+            Dim udp = Member(Of SysNetwork.ClsUdp)(form, "m_Udp")
+            Dim events As New List(Of String)
+            AddHandler udp.UDPReceivedEvent, Sub(bytes) events.Add(If(bytes Is Nothing, "(nothing)", SysNetwork.ModNetwork.BytesToString(bytes)))
+            AddHandler udp.UDPExceptionEvent, Sub(code, msg) events.Add("error " & code)
+            Using back As New Net.Sockets.UdpClient
+                back.Send(Text.Encoding.UTF8.GetBytes("late"), 4, "127.0.0.1", 9001)
+            End Using
+            Threading.Thread.Sleep(300)
             click("BtnUdpClose")
+            WaitFor(Function() events.Count > 1, 1000)
+            Assert.Equal({"late"}, events)
 
             ' Ping.
             click("BtnPing")

@@ -57,6 +57,8 @@ Public Class ClsUdp
                 Catch ex As Exception
                     If m_BWReceive.CancellationPending = True Then
                         e.Cancel = True
+                    Else
+                        Throw
                     End If
                 End Try
             End If
@@ -65,12 +67,13 @@ Public Class ClsUdp
 
     ''' <summary>
     ''' Runs on the thread that started the worker when it has a synchronization context, such as
-    ''' the UI thread. A receive error without cancellation leaves Result Nothing, and the event
-    ''' passes Nothing.
+    ''' the UI thread. A receive error without cancellation is reported as code 99, and the worker
+    ''' is not started again.
     ''' </summary>
     Private Sub m_BWReceive_RunWorkerCompleted(sender As Object, e As RunWorkerCompletedEventArgs)
         Try
             If e.Cancelled = False Then
+                If e.Error IsNot Nothing Then Throw e.Error
                 Dim res() As Byte = e.Result
                 RaiseEvent UDPReceivedEvent(res)
 
@@ -98,6 +101,7 @@ Public Class ClsUdp
             Try
                 m_Udp.Close()
                 m_Udp.Dispose()
+                m_Udp = Nothing
             Catch ex As Exception
                 RaiseEvent UDPExceptionEvent(999, ex.Message)
             End Try

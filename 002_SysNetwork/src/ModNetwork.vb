@@ -121,6 +121,8 @@ Public Module ModNetwork
             End If
         Catch ex As Exception
             Return False
+        Finally
+            pingSender.Dispose()
         End Try
 
 
