@@ -111,6 +111,12 @@ Public Class ControlTests
         grid.Rows(2).Cells("colNo").Value = 1
         Assert.Equal({"c", "a", "b"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
         Assert.Equal({1, 2, 3}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
+        ' Text that is no number leaves the row where it is; a larger number moves it down, and
+        ' only the rows it passes move up.
+        grid.Rows(0).Cells("colNo").Value = "x"
+        grid.Rows(0).Cells("colNo").Value = 2
+        Assert.Equal({"a", "c", "b"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
+        Assert.Equal({1, 2, 3}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
         grid.FindForm().Close()
     End Sub
 
@@ -158,6 +164,14 @@ Public Class ControlTests
         grid.RemoveRow()
         Assert.Equal({"bee", "c"}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CStr(r.Cells("colName").Value)).ToArray())
         Assert.Equal({1, 2}, grid.Rows.Cast(Of DataGridViewRow).Where(Function(r) Not r.IsNewRow).Select(Function(r) CInt(r.Cells("colNo").Value)).ToArray())
+        ' A row above the scrolled view is scrolled to, and the editor opens on its cell.
+        For i = 1 To 40
+            grid.AddNewRow()
+        Next
+        grid.FirstDisplayedScrollingRowIndex = 20
+        grid.DisplayInput(10, name.Index)
+        Assert.Equal(10, grid.FirstDisplayedScrollingRowIndex)
+        Assert.Equal(grid.GetCellDisplayRectangle(name.Index, 10, False).Location, Member(Of CtlTextBox)(grid, "m_TxtInput").Location)
         grid.FindForm().Close()
     End Sub
 
@@ -174,19 +188,11 @@ Public Class ControlTests
         kind.SetColumnProperty(DataGridViewColumnEx.InputModeEnum.ComboBox, TextFormatEnum.Text, HorizontalAlignment.Left, True, True)
         kind.DataTable = kinds
         grid.AddColumn("colOn", "On").SetColumnProperty(DataGridViewColumnEx.InputModeEnum.CheckBox, TextFormatEnum.Text, HorizontalAlignment.Center, True, True)
+        Assert.Equal(DataGridViewContentAlignment.MiddleCenter, grid.Columns("colOn").DefaultCellStyle.Alignment)
         grid.AddColumn("colDay", "Day").SetColumnProperty(DataGridViewColumnEx.InputModeEnum.DateBox, TextFormatEnum.Text, HorizontalAlignment.Left, True, True)
         Dim row = grid.AddNewRow()
         Dim completed As String = Nothing
         AddHandler grid.CellInputCompleted, Sub(cell, cancelled, changed) completed = cell.Value & "/" & cell.Tag & "/" & cancelled & "/" & changed
-
-        ' The list opens on its first item, which the cell takes; a pick commits and closes it.
-        grid.DisplayInput(0, 0)
-        Assert.Equal("Apple", row.Cells(0).Value)
-        Member(Of CtlComboBox)(grid, "m_CboInput").SelectedValue = "B"
-        Assert.Equal("Banana/B/False/True", completed)
-        ' A value written from code is looked up in the table.
-        row.Cells(0).Value = "A"
-        Assert.Equal("Apple", row.Cells(0).Value)
 
         ' 1 shows as checked; the check box writes the glyph and "1" or "0".
         row.Cells(1).Value = 1
@@ -196,7 +202,21 @@ Public Class ControlTests
         Assert.True(check.Checked)
         check.Checked = False
         Assert.Equal("☐/0", row.Cells(1).Value & "/" & row.Cells(1).Tag)
+
+        ' The date editor opens on an empty cell without writing it, and the check box closes.
+        grid.DisplayInput(0, 2)
+        Assert.Null(row.Cells(2).Value)
+        Assert.False(check.Visible)
         grid.InputOK()
+
+        ' The list opens on its first item, which the cell takes; a pick commits and closes it.
+        grid.DisplayInput(0, 0)
+        Assert.Equal("Apple", row.Cells(0).Value)
+        Member(Of CtlComboBox)(grid, "m_CboInput").SelectedValue = "B"
+        Assert.Equal("Banana/B/False/True", completed)
+        ' A value written from code is looked up in the table.
+        row.Cells(0).Value = "A"
+        Assert.Equal("Apple", row.Cells(0).Value)
 
         ' The date is written as it changes; OK reports the change, Cancel puts the old one back.
         row.Cells(2).Value = "2026/12/01"
@@ -263,11 +283,14 @@ Public Class ControlTests
         UseDialogLanguage(0)
         Dim seen As String = Nothing
         AnswerNextDialog(Sub(dialog)
-                             seen = Member(Of Button)(dialog, "BtnYes").Text & "/" & Member(Of Button)(dialog, "BtnNo").Text & "/" & Member(Of Button)(dialog, "BtnOK").Visible
+                             Dim yes = Member(Of Button)(dialog, "BtnYes")
+                             seen = yes.Text & "/" & Member(Of Button)(dialog, "BtnNo").Text & "/" & yes.Visible & "/" & Member(Of Button)(dialog, "BtnOK").Visible
                              Member(Of Button)(dialog, "BtnNo").PerformClick()
+                             dialog.Close()
                          End Sub)
-        Assert.Equal(SysMsgBoxResult.No, SysMsgBox("Go on?", SysMsgBoxStyle.YesNo, "Question"))
-        Assert.Equal("Yes/No/False", seen)
+        ' An icon beside the buttons changes nothing.
+        Assert.Equal(SysMsgBoxResult.No, SysMsgBox("Go on?", SysMsgBoxStyle.YesNo Or SysMsgBoxStyle.Question, "Question"))
+        Assert.Equal("Yes/No/True/False", seen)
         AnswerNextDialog(Sub(dialog) Member(Of Button)(dialog, "BtnOK").PerformClick())
         Assert.Equal(SysMsgBoxResult.OK, SysMsgBox("Done", SysMsgBoxStyle.Information Or SysMsgBoxStyle.OkOnly, "Info"))
     End Sub
@@ -291,8 +314,55 @@ Public Class ControlTests
     End Sub
 End Class
 
-''' <summary>The value controls of SysAppCtl that no screen of the program uses.</summary>
+''' <summary>The controls of SysAppCtl that no screen of the program uses.</summary>
 Public Class ValueControlTests
+    <Fact>
+    Public Sub PictureButtonEnlargesOnEachHoverAfterAClick()
+        Dim button = ControlTests.OnForm(New CtlPicButton With {.IsShowClickedImage = True})
+        Dim small = Member(Of PictureBox)(button, "PictureBox2")
+        Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(small, {EventArgs.Empty})
+        raise("OnMouseEnter")
+        raise("OnClick")
+        raise("OnMouseLeave")
+        Assert.True(WaitFor(Function() small.Visible AndAlso Not Member(Of Timer)(button, "TmrIsShowBigPicture").Enabled))
+        raise("OnMouseEnter")
+        Assert.True(Member(Of PictureBox)(button, "PictureBox1").Visible)
+        button.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub ScrollTextBoxTakesANumberBeyondLongAsItsLimit()
+        Dim box = ControlTests.OnForm(New CtlScrollTextBox With {.Maximum = 100})
+        Dim text = Member(Of CtlTextBox)(box, "CTxtValue")
+        Dim typed = Member(Of TextBox)(text, "Txt")
+        ' Typed and entered; then typed again and left, with the value at the limit already.
+        text.Focus()
+        typed.Text = "99999999999999999999"
+        GetType(Control).GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(typed, {New KeyEventArgs(Keys.Enter)})
+        Assert.Equal(100L, box.Value)
+        typed.Text = "99999999999999999999"
+        box.FindForm().Controls(0).Focus()
+        Assert.Equal("100", text.Text)
+        box.FindForm().Close()
+    End Sub
+
+    <Fact>
+    Public Sub CheckBoxStaysReadOnlyOrEditableAsSet()
+        ' Read-only set before the form shows, with a layout pass while it is hidden.
+        Dim form As New Form
+        Dim locked As New CtlCheckBox With {.IsReadOnly = True}
+        form.Controls.Add(locked)
+        locked.PerformLayout()
+        ' An editable one that shows its combo box.
+        Dim combo As New CtlCheckBox With {.Top = 40}
+        form.Controls.Add(combo)
+        form.Show()
+        combo.DisplayStyle = CtlCheckBox.DisplayStyleEnum.ComboBox
+        Assert.Equal({True, False, True}, {locked.IsReadOnly, Member(Of TextBox)(locked, "Txt").Visible, Member(Of Label)(locked, "Lbl").Visible})
+        Assert.Equal({False, False, True}, {combo.IsReadOnly, Member(Of Label)(combo, "Lbl").Visible, Member(Of CtlComboBox)(combo, "CCbo").Visible})
+        form.Close()
+    End Sub
+
     <Fact>
     Public Sub DateTimeBoxKeepsTheDateTheTimeOrBoth()
         Dim box = ControlTests.OnForm(New CtlDateTimeBox)

@@ -21,7 +21,7 @@ Public Class ClsUtility
 
     ''' <summary>
     ''' Fewer than one decimal gives no fractional part. Nothing or empty input counts as 0. Without
-    ''' a separator and with no decimals, CLng rounds half to even, so 2.5 gives "2".
+    ''' a separator and with no decimals, Math.Round rounds half to even, so 2.5 gives "2".
     ''' </summary>
     Public Shared Function NumberFormat(value As Object, Optional decimals As Integer = 2, Optional separator As Boolean = False) As String
         Dim str As String = ""
@@ -38,7 +38,7 @@ Public Class ClsUtility
             End If
         Else
             If String.IsNullOrEmpty(str) Then
-                Return CLng(value)
+                Return Math.Round(CDec(value))
             Else
                 Return Format(CDec(value), "0." & str)
             End If

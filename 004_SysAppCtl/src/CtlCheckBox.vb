@@ -22,14 +22,16 @@ Public Class CtlCheckBox
 
 #Region "Properties"
     ''' <summary>
-    ''' The read-only state is the label's visibility. The label shows the text in place of the text
-    ''' field and the combo box.
+    ''' The label shows the text in place of the text field and the combo box while read-only. The
+    ''' state is kept apart from the label, whose Visible reads False while the form is hidden.
     ''' </summary>
+    Private m_IsReadOnly As Boolean
     Public Property IsReadOnly() As Boolean
         Get
-            Return Me.Lbl.Visible = True
+            Return m_IsReadOnly
         End Get
         Set(ByVal Value As Boolean)
+            m_IsReadOnly = Value
             Me.Lbl.Visible = Value
 
             Me.Txt.Visible = Value = False
@@ -170,7 +172,7 @@ Public Class CtlCheckBox
     End Sub
 
     Private Sub TxtCheckBox_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt.VisibleChanged
-        Me.Lbl.Visible = Not Me.Txt.Visible
+        Me.Lbl.Visible = Me.IsReadOnly
     End Sub
 
     Private Sub Txt_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Txt.TextChanged

@@ -157,9 +157,8 @@ Public Class CtlDataGridViewEx
         If Me.AllowDisplayInput AndAlso 0 <= c AndAlso c <= Me.Columns.Count - 1 AndAlso UCase(Me.Columns(c).GetType.Name) = UCase("DataGridViewColumnEx") Then
             Dim eco As DataGridViewColumnEx = Me.Columns(c)
             If 0 <= r AndAlso eco.AllowDisplayInput Then
-                ' Scrolls only when the row is below the visible area. Rows above it are not
-                ' scrolled into view.
-                If r >= Me.FirstDisplayedScrollingRowIndex + Me.DisplayedRowCount(False) Then
+                ' Scrolls when the row is above or below the visible area.
+                If r < Me.FirstDisplayedScrollingRowIndex OrElse r >= Me.FirstDisplayedScrollingRowIndex + Me.DisplayedRowCount(False) Then
                     Me.FirstDisplayedScrollingRowIndex = r
                 End If
 
@@ -176,6 +175,11 @@ Public Class CtlDataGridViewEx
                 m_CboInput.Visible = False
                 m_DtDateInput.Visible = False
                 m_DtTimeInput.Visible = False
+                m_ChkInput.Visible = False
+                ' OK and Cancel, and the cell they hold, belong to the editor that was open.
+                m_BtnOK.Visible = False
+                m_BtnOK.Tag = Nothing
+                m_BtnCancel.Tag = Nothing
                 Select Case eco.InputMode
                     Case DataGridViewColumnEx.InputModeEnum.TextBox
                         ' Detached so that moving and focusing the text editor below does not
@@ -230,7 +234,7 @@ Public Class CtlDataGridViewEx
                         m_CboInput.DroppedDown = True
                         m_CboInput.Focus()
                     Case DataGridViewColumnEx.InputModeEnum.DateBox, DataGridViewColumnEx.InputModeEnum.DateTimeBox
-                        RemoveHandler m_DtTimeInput.ValueChanged, AddressOf m_DtTimeInput_ValueChanged
+                        RemoveHandler m_DtDateInput.ValueChanged, AddressOf m_DtDateInput_ValueChanged
                         m_DtDateInput.Tag = cell
                         m_DtDateInput.Left = Me.GetCellDisplayRectangle(c, r, False).X
                         m_DtDateInput.Top = Me.GetCellDisplayRectangle(c, r, False).Y
@@ -256,7 +260,7 @@ Public Class CtlDataGridViewEx
                         End If
                         m_DtDateInput.Visible = True
                         m_DtDateInput.Focus()
-                        AddHandler m_DtTimeInput.ValueChanged, AddressOf m_DtTimeInput_ValueChanged
+                        AddHandler m_DtDateInput.ValueChanged, AddressOf m_DtDateInput_ValueChanged
                     Case DataGridViewColumnEx.InputModeEnum.TimeBox
                         RemoveHandler m_DtTimeInput.ValueChanged, AddressOf m_DtTimeInput_ValueChanged
                         m_DtTimeInput.Tag = cell
@@ -327,7 +331,7 @@ Public Class CtlDataGridViewEx
 
 #Region "輸入事件"
     '輸入-按鈕事件
-    Private Sub m_TxtInput_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_ChkInput.KeyDown, m_TxtInput.KeyDown, m_CboInput.KeyDown, m_DtDateInput.KeyDown
+    Private Sub m_TxtInput_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles m_ChkInput.KeyDown, m_TxtInput.KeyDown, m_CboInput.KeyDown, m_DtDateInput.KeyDown, m_DtTimeInput.KeyDown
         If e.KeyCode = Keys.Tab OrElse e.KeyCode = Keys.Enter Then
             Dim row As DataGridViewRow
             Dim cell As DataGridViewCell = sender.Tag
@@ -641,7 +645,7 @@ Public Class CtlDataGridViewEx
         If (keyData = Keys.Tab OrElse keyData = Keys.Enter OrElse keyData = Keys.Up OrElse _
                     keyData = Keys.Down OrElse keyData = Keys.Left OrElse _
                     keyData = Keys.Right OrElse keyData = Keys.Home OrElse keyData = Keys.End) AndAlso _
-                    (m_TxtInput.Focused OrElse m_CboInput.Visible OrElse m_DtDateInput.Visible) Then
+                    (m_TxtInput.Focused OrElse m_CboInput.Visible OrElse m_DtDateInput.Visible OrElse m_DtTimeInput.Visible OrElse m_ChkInput.Visible) Then
             Dim e As New KeyEventArgs(keyData)
             If m_TxtInput.Focused Then
                 m_TxtInput_KeyDown(m_TxtInput, e)
@@ -796,10 +800,10 @@ Public Class CtlDataGridViewEx
                         cell.Tag = 0
                     End If
                 End If
-                If TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).IsSerialNumber Then
-                    ' A serial cell must hold numeric text, because CInt converts it here. The
-                    ' number is 1-based, as AddNewRow, InsertNewRow and RemoveRow write it, so
-                    ' the target row index is one less.
+                If TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).IsSerialNumber AndAlso IsNumeric(serialNumber) Then
+                    ' Only a number moves the row; other text stays as typed. The number is
+                    ' 1-based, as AddNewRow, InsertNewRow and RemoveRow write it, so the target row
+                    ' index is one less.
                     Dim target As Integer = CInt(serialNumber) - 1
                     If target <> e.RowIndex Then
                         If target > Me.Rows.Count - 1 Then
@@ -809,7 +813,7 @@ Public Class CtlDataGridViewEx
                         Else
                             '重新安插、重置序號
                             If target > e.RowIndex Then
-                                For r As Integer = e.RowIndex + 1 To Rows.Count - 1
+                                For r As Integer = e.RowIndex + 1 To target
                                     Me.Rows(r).Cells(e.ColumnIndex).Value = r
                                 Next
                             Else

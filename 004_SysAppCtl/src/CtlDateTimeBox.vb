@@ -154,6 +154,7 @@ Public Class CtlDateTimeBox
         Set(ByVal value As DateTimeStyleEnum)
             m_DateTimeStyleEnum = value
             SetSize()
+            DateTimeChanged()
         End Set
     End Property
     Public Property TimeFormat() As DateTimePickerFormat
@@ -183,6 +184,7 @@ Public Class CtlDateTimeBox
         Set(ByVal value As Boolean)
             TextBox1.ReadOnly = value
             TextBox2.ReadOnly = value
+            DateTimeChanged()
             If value = True Then
                 TextBox1.BackColor = LblCaptionL.BackColor
                 TextBox2.BackColor = LblCaptionL.BackColor

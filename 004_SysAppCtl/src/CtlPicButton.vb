@@ -181,8 +181,9 @@ Public Class CtlPicButton
     End Sub
     Private Sub PictureBox1_MouseLeave(ByVal sender As Object, ByVal e As System.EventArgs) Handles PictureBox1.MouseLeave, PictureBox2.MouseLeave, PictureBox3.MouseLeave
         OnMouseLeave(e)
-        ' Only the flag changes here; the next timer tick does the visible swap.
+        ' Only the flags change here; the next timer tick does the visible swap.
         m_IsShowBigPicture = False
+        m_IsClicked = False
     End Sub
     Private Sub PictureBox1_MouseMove(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles PictureBox1.MouseMove
     End Sub

@@ -84,10 +84,12 @@ Partial Public Class CtlProgressBar
 	End Sub
 	Private Sub SetProgressDisplay()
 		Dim g As Graphics = ProgressBar1.CreateGraphics
-		Dim Str As String = ProgressBar1.Value & "%"
+		Dim Str As String = Format((ProgressBar1.Value - ProgressBar1.Minimum) / (ProgressBar1.Maximum - ProgressBar1.Minimum), "0%")
 		Dim f As New Font(Me.Font, FontStyle.Regular)
 		Dim p As New PointF((ProgressBar1.Width / 2) - 17, (ProgressBar1.Height / 2) - 7)
 		g.DrawString(Str, f, System.Drawing.Brushes.Black, p)
+		f.Dispose()
+		g.Dispose()
 	End Sub
 	Private Sub ProgressBar1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ProgressBar1.Click
 		Call RaiseEventClick(Me, e)

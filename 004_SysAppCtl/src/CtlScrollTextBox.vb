@@ -66,7 +66,7 @@ Public Class CtlScrollTextBox
             ' Skip the update only when both the stored value and the displayed text already
             ' match. This repairs edited or non-numeric text even when the number is the same, and
             ' avoids raising ValueChanged for no change.
-            If Not (m_Value = Value AndAlso IsNumeric(CTxtValue.Text) AndAlso CLng(CTxtValue.Text) = Value) Then
+            If Not (m_Value = Value AndAlso IsNumeric(CTxtValue.Text) AndAlso Math.Round(CDbl(CTxtValue.Text)) = Value) Then
                 m_Value = Value
                 CTxtValue.Text = CStr(Value)
                 CTxtValue.SelectionStart = CTxtValue.Text.Length
@@ -259,10 +259,10 @@ Public Class CtlScrollTextBox
     End Sub
 
     Private Sub CTxtValue_LostFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles CTxtValue.LostFocus
-        ' IsNumeric guards CLng so stray text cannot throw. The Value setter then clamps and
-        ' rewrites the text.
+        ' IsNumeric guards the conversion so stray text cannot throw, and a number beyond the
+        ' limits, even beyond Long, is taken as the limit. The Value setter then rewrites the text.
         If IsNumeric(CTxtValue.Text) Then
-            Value = CLng(CTxtValue.Text)
+            Value = CLng(Math.Min(Math.Max(CDbl(CTxtValue.Text), Minimum), Maximum))
         Else
             ' With no Tag yet, unparseable text is left as typed and Value keeps its old number.
             If CTxtValue.Tag IsNot Nothing Then
@@ -279,7 +279,7 @@ Public Class CtlScrollTextBox
         ' Enter commits the same way as losing focus.
         If e.KeyCode = Keys.Enter Then
             If IsNumeric(CTxtValue.Text) Then
-                Value = CLng(CTxtValue.Text)
+                Value = CLng(Math.Min(Math.Max(CDbl(CTxtValue.Text), Minimum), Maximum))
             Else
                 If CTxtValue.Tag IsNot Nothing Then
                     If IsNumeric(CTxtValue.Tag) Then

@@ -78,7 +78,7 @@ Partial Public Class CtlSwitch
     ''' </summary>
     Private Sub SetCheckedChangedLayout()
         If (m_Checked) Then
-            LblButton.Left = Me.LblCaptionR.Left - LblButton.Width
+            LblButton.Left = Me.LblFlag.Left + Me.LblFlag.Width - LblButton.Width
             LblFlag.BackColor = Color.Orange
         Else
             LblButton.Left = Me.LblCaptionL.Width

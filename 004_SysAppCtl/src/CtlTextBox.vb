@@ -333,26 +333,25 @@ Public Sub New()
     End Sub
 
     Private Sub Txt_KeyPress(sender As Object, e As KeyPressEventArgs) Handles Txt.KeyPress
-        ' Codes used below: 8 backspace, 45 minus, 46 decimal point, 48 to 57 digits. Setting
-        ' KeyChar to Chr(0) drops the key.
+        ' Codes used below: 45 minus, 46 decimal point, 48 to 57 digits; control keys such as
+        ' backspace and the clipboard's pass. Setting KeyChar to Chr(0) drops the key.
         Dim keyAscii As Integer = Asc(e.KeyChar)
         If TextFormat = ModAppCtl.TextFormatEnum.Number OrElse TextFormat = ModAppCtl.TextFormatEnum.Currency Then
-            If keyAscii <> 8 Then
+            If Not Char.IsControl(e.KeyChar) Then
                 If keyAscii = 45 Then 'minus
                     ' Minus is accepted only with the caret at the start of the text.
-                    If Txt.Text.IndexOf(e.KeyChar) > 0 OrElse Txt.SelectionStart > 0 Then
+                    If Txt.Text.IndexOf(e.KeyChar) >= 0 OrElse Txt.SelectionStart > 0 Then
                         e.KeyChar = Chr(0)
                     End If
                 ElseIf keyAscii = 46 Then
-                    ' A second decimal point is dropped once one already appears after the first
-                    ' character.
-                    If Txt.Text.IndexOf(e.KeyChar) > 0 Then e.KeyChar = Chr(0)
+                    ' A second decimal point is dropped.
+                    If Txt.Text.IndexOf(e.KeyChar) >= 0 Then e.KeyChar = Chr(0)
                 ElseIf keyAscii > 57 OrElse keyAscii < 48 Then
                     e.KeyChar = Chr(0)
                 End If
             End If
         ElseIf TextFormat = ModAppCtl.TextFormatEnum.Int Then
-            If keyAscii <> 8 Then
+            If Not Char.IsControl(e.KeyChar) Then
                 If keyAscii > 57 OrElse keyAscii < 48 Then e.KeyChar = Chr(0)
             End If
         End If

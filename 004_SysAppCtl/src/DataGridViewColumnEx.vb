@@ -58,9 +58,8 @@ Public Class DataGridViewColumnEx
     Public Sub SetColumnProperty(inputMode As InputModeEnum, textFormat As ModAppCtl.TextFormatEnum, textAlignment As HorizontalAlignment, allowDisplayInput As Boolean, allowEdit As Boolean, _
                                      Optional isSerialNumber As Boolean = False)
         Me.InputMode = inputMode
-        ' The HorizontalAlignment argument is converted by its numeric value into a
-        ' DataGridViewContentAlignment.
-        Me.TextAlignment = textAlignment
+        ' The HorizontalAlignment argument becomes the middle alignment of the same side.
+        Me.TextAlignment = If(textAlignment = HorizontalAlignment.Right, DataGridViewContentAlignment.MiddleRight, If(textAlignment = HorizontalAlignment.Center, DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.MiddleLeft))
         Me.TextFormat = textFormat
         Me.AllowDisplayInput = allowDisplayInput
         Me.AllowEdit = allowEdit

@@ -23,12 +23,12 @@ Public Class FrmMsgBox
     ' Both button groups start hidden so that at most one of them shows.
     BtnOK.Visible = False
     PlYesNo.Visible = False
-    ' The style is matched as a whole value, not by bits: only OkOnly (0), YesNo (4) and
-    ' Information (64) show buttons.
-    Select Case style
-      Case SysMsgBoxStyle.OkOnly, SysMsgBoxStyle.Information
+    ' Only the button part of the style (its low three bits) is matched, so an icon added to it
+    ' changes nothing: OkOnly and OkCancel show OK, YesNo and YesNoCancel show Yes and No.
+    Select Case style And CType(7, SysMsgBoxStyle)
+      Case SysMsgBoxStyle.OkOnly, SysMsgBoxStyle.OkCancel, SysMsgBoxStyle.Information
         BtnOK.Visible = True
-      Case SysMsgBoxStyle.YesNo
+      Case SysMsgBoxStyle.YesNo, SysMsgBoxStyle.YesNoCancel
         PlYesNo.Visible = True
     End Select
   End Sub

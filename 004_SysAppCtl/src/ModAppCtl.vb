@@ -89,17 +89,18 @@ Public Module ModAppCtl
   Public Function SysInputBox(prompt As String, Optional title As String = "", Optional defaultResponse As String = "",
                            Optional xPos As Integer = -1, Optional yPos As Integer = -1, Optional inputFormat As TextFormatEnum = TextFormatEnum.Text) As String
 
-    Dim frmInputBx As New FrmInputBox
+    Using frmInputBx As New FrmInputBox
 
-    frmInputBx.Init(prompt, title, defaultResponse, xPos, yPos)
-    frmInputBx.InputFormat = inputFormat
-    frmInputBx.SetLang()
-    frmInputBx.ShowDialog()
-    ' Cancel and the title-bar close both land here and return an empty string, the same result as
-    ' OK with an empty box.
-    If frmInputBx.DialogResult = DialogResult.OK Then
-      Return frmInputBx.InputText
-    End If
+      frmInputBx.Init(prompt, title, defaultResponse, xPos, yPos)
+      frmInputBx.InputFormat = inputFormat
+      frmInputBx.SetLang()
+      frmInputBx.ShowDialog()
+      ' Cancel and the title-bar close both land here and return an empty string, the same result as
+      ' OK with an empty box.
+      If frmInputBx.DialogResult = DialogResult.OK Then
+        Return frmInputBx.InputText
+      End If
+    End Using
     Return ""
   End Function
 
@@ -120,6 +121,7 @@ Public Module ModAppCtl
     ' Keeps the box in front of other windows even when its caller is not the active window.
     sysMsgBox0.TopMost = True
     sysMsgBox0.ShowDialog()
+    sysMsgBox0.Dispose()
     ' Stays 0, which no SysMsgBoxResult member holds, if the box is closed without clicking a
     ' button.
     Return sysMsgBox0.MsgBoxResult
