@@ -70,12 +70,48 @@ Public Class DBTests
     End Sub
 
     <Fact>
+    Public Sub AFailedStatementIsReportedAndItsTransactionKeepsNothing()
+        m_DB.ExecuteNonQuery("create table KEYED (ID INT PRIMARY KEY, NAME VARCHAR(20) CHECK (NAME <> 'bad'))")
+        m_DB.ExecuteNonQuery("insert into KEYED values (1, 'one')")
+        Dim keyed = Function(sql As String)
+                        Dim table = m_DB.GetDataSet(sql).Tables(0)
+                        table.TableName = sql.Split(" "c)(3)
+                        table.PrimaryKey = {table.Columns("ID")}
+                        Return table
+                    End Function
+        Dim stored = Function() String.Join(",", keyed("select * from KEYED order by ID").Rows.Cast(Of DataRow).Select(Function(r) r("ID") & ":" & r("NAME")))
+        Dim dt = keyed("select * from KEYED order by ID")
+        Assert.False(m_DB.InsertRow(dt.Rows.Add(3, "bad")))
+        dt.Rows(1).Delete()
+        dt.AcceptChanges()
+        dt.Rows.Add(2, "two")
+        dt.Rows.Add(3, "bad")
+        Assert.False(m_DB.InsertTable(dt))
+        Assert.Equal("1:one", stored())
+        dt = keyed("select * from KEYED order by ID")
+        dt.Rows(0)("NAME") = "uno"
+        dt.Rows.Add(3, "bad")
+        Assert.False(m_DB.UpdateTable(dt))
+        Assert.Equal("1:one", stored())
+        Assert.Equal(DataRowState.Modified, dt.Rows(0).RowState)
+        Assert.False(m_DB.TruncateTable("NOTABLE"))
+        ' A row whose update fails keeps the values the user gave it.
+        m_DB.ExecuteNonQuery("create table FILES (ID INT, DATA BLOB, NAME VARCHAR(20))")
+        m_DB.ExecuteNonQuery("insert into FILES values (1, x'00', 'a')")
+        Dim files = keyed("select * from FILES")
+        files.Rows(0)("NAME") = "b"
+        Assert.False(m_DB.UpdateRow(files.Rows(0)))
+        Assert.Equal("b", files.Rows(0)("NAME"))
+    End Sub
+
+    <Fact>
     Public Sub TablesGoToXmlAndJsonAndBack()
         m_DB.ExecuteNonQuery("insert into ITEMS values (1, 'one')")
         m_DB.ExecuteNonQuery("insert into ITEMS values (2, 'a<b')")
         Dim dt = Items()
         Dim xml = DataTableToXML(dt)
         Assert.Contains("<ITEMS>", xml)
+        Assert.Equal("a<b", XMLToDataTable(xml).Rows(1)("NAME"))
         Dim json = DataTableToJson(dt)
         Assert.Equal("{""ITEMS"":[{""ID"":1,""NAME"":""one""},{""ID"":2,""NAME"":""a\u003Cb""}]}", json)
         Dim back = JsonToDataTable(json)

@@ -72,9 +72,10 @@ Public Class ClsDBWorker
         ' Returns the affected row count, or -1 on any failure, so callers must check for -1
         ' rather than catch exceptions.
         Try
-            Dim cmd As DbCommand = m_CN.CreateCommand()
-            cmd.CommandText = cmdText
-            Return cmd.ExecuteNonQuery()
+            Using cmd As DbCommand = m_CN.CreateCommand()
+                cmd.CommandText = cmdText
+                Return cmd.ExecuteNonQuery()
+            End Using
         Catch dbEx As DbException
             Return -1
         Catch ex As Exception
@@ -106,7 +107,7 @@ Public Class ClsDBWorker
 
                 ' Drops the comma after the last column before closing the list.
                 sqltxt = sqltxt.Substring(0, sqltxt.Length - 1) & ")"
-                ExecuteNonQuery(sqltxt)
+                If ExecuteNonQuery(sqltxt) = -1 Then Return False
 
             End If        
 
@@ -120,14 +121,14 @@ Public Class ClsDBWorker
     ''' table insert
     Public Function InsertTable(ByVal dt As DataTable) As Boolean
         Dim dbTran As DbTransaction
-        ' All rows are inserted in one transaction, so a thrown error rolls back every row written
-        ' so far.
+        ' All rows are inserted in one transaction, so a row that fails rolls back every row
+        ' written so far.
         dbTran = m_CN.BeginTransaction()
 
         Try
             ' Row states are ignored here, so every row in the table is inserted.
             For Each row As DataRow In dt.Rows
-                InsertRow(row)
+                If Not InsertRow(row) Then Throw New DataException("insert failed")
             Next
             dbTran.Commit()
             Return True
@@ -147,14 +148,14 @@ Public Class ClsDBWorker
             For Each row As DataRow In dt.Rows
                 Select Case row.RowState
                     Case DataRowState.Added
-                        InsertRow(row)
+                        If Not InsertRow(row) Then Throw New DataException("insert failed")
 
                     Case DataRowState.Modified
-                        UpdateRow(row)
+                        If Not UpdateRow(row) Then Throw New DataException("update failed")
                     ' Deleted rows stay in Rows until AcceptChanges, which is why they can still
                     ' be visited and deleted here.
                     Case DataRowState.Deleted
-                        DeleteRow(row)
+                        If Not DeleteRow(row) Then Throw New DataException("delete failed")
                 End Select
             Next
             dbTran.Commit()
@@ -172,7 +173,7 @@ Public Class ClsDBWorker
     Public Function TruncateTable(ByVal tableName As String) As Boolean
         Try
             Dim sql As String = "delete from " & tableName
-            ExecuteNonQuery(sql)
+            If ExecuteNonQuery(sql) = -1 Then Return False
             Return True
         Catch ex As Exception
             Return False
@@ -207,7 +208,7 @@ Public Class ClsDBWorker
             sql &= sqlval.Substring(0, sqlval.Length - 1) & ")"
 
             cmd.CommandText = sql
-            ExecuteCommand(cmd)
+            If ExecuteCommand(cmd) = -1 Then Return False
 
             Return True
         Catch ex As Exception
@@ -219,6 +220,7 @@ Public Class ClsDBWorker
     Public Function UpdateRow(ByVal row As DataRow) As Boolean
         Dim sql As String
         Dim sqlwhere As String
+        Dim rejected As DataRow = Nothing
         Try
             Dim cmd As DbCommand = m_CN.CreateCommand()
             sql = "update " & QuoteName(row.Table.TableName) & " set "
@@ -234,6 +236,7 @@ Public Class ClsDBWorker
             ' From here the row holds the original values, which the WHERE clause needs to find
             ' the stored record. Each changed column is copied back into the row as it is found.
             row.RejectChanges()
+            rejected = saveRow
 
             For Each col As DataColumn In row.Table.Columns
                 If row.Table.PrimaryKey.Contains(col) Then
@@ -296,12 +299,14 @@ Public Class ClsDBWorker
                 sql &= sqlwhere
 
                 cmd.CommandText = sql
-                ExecuteCommand(cmd)
+                If ExecuteCommand(cmd) = -1 Then Return False
 
             End If
 
             Return True
         Catch ex As Exception
+            ' An error after RejectChanges puts the user's values back into the row.
+            If rejected IsNot Nothing Then row.ItemArray = rejected.ItemArray
             Return False
         End Try
     End Function
@@ -330,7 +335,7 @@ Public Class ClsDBWorker
             sql &= sqlwhere
 
             cmd.CommandText = sql
-            ExecuteCommand(cmd)
+            If ExecuteCommand(cmd) = -1 Then Return False
 
             Return True
         Catch ex As Exception
@@ -348,6 +353,7 @@ Public Class ClsDBWorker
             daTable.SelectCommand = cmd
             daTable.Fill(dsTable)
             daTable.Dispose()
+            cmd.Dispose()
 
             Return dsTable
         Catch dbEx As DbException
@@ -386,13 +392,14 @@ Public Class ClsDBWorker
     ''' command execute
     Private Function ExecuteCommand(ByVal cmd As DbCommand) As Integer
         Try
-            ' Failures return -1 instead of throwing, so the row methods above still return True
-            ' after a failed statement.
+            ' Failures return -1 instead of throwing; the row methods above then return False.
             Return cmd.ExecuteNonQuery()
         Catch dbEx As DbException
             Return -1
         Catch ex As Exception
             Return -1
+        Finally
+            cmd.Dispose()
         End Try
     End Function
 

@@ -62,7 +62,7 @@ Public Module ModDBLib
 				' column inside a DataTable root.
 				sb.AppendLine("<" & dt.TableName & ">")
 				For col As Integer = 0 To dt.Columns.Count - 1
-					sb.AppendLine("<" & dt.Columns(col).ColumnName & ">" & dt.Rows(row)(col) & "</" & dt.Columns(col).ColumnName & ">")
+					sb.AppendLine("<" & dt.Columns(col).ColumnName & ">" & Security.SecurityElement.Escape(dt.Rows(row)(col) & "") & "</" & dt.Columns(col).ColumnName & ">")
 				Next
 				sb.AppendLine("</" & dt.TableName & ">")
 			Next
