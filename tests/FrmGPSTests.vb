@@ -28,11 +28,39 @@ Public Class FrmGPSTests
 
     <Fact>
     Public Sub ThePortIsListedAndStartShowsThePositionUntilStop()
+        ' Beside the module: a device on a port that answers ERROR to everything, and a saved port
+        ' that is gone.
+        Dim other = Process.Start(New ProcessStartInfo("socat", "pty,raw,echo=0,link=/dev/ttyUSB8 SYSTEM:'while echo ERROR; do sleep 0.2; done'") With {.UseShellExecute = False})
+        Assert.True(WaitFor(Function() IO.File.Exists("/dev/ttyUSB8")))
+        SysUtility.modUtility.SetConfigValue("PortName", "/dev/ttyUSB7")
         PrepareProgramForm()
         Using form As New UWVMSControls.FrmGPS
             form.Init()
             form.Show()
+            Dim boxes As Integer
+            Dim closer As New Timer With {.Interval = 100, .Enabled = True}
+            AddHandler closer.Tick, Sub()
+                                        For Each box In Application.OpenForms.Cast(Of Form).Where(Function(f) f.GetType().Name = "MessageBoxForm").ToList()
+                                            boxes += 1
+                                            box.Close()
+                                        Next
+                                    End Sub
+            Dim start = Member(Of Button)(form, "BtnStart")
+            start.PerformClick()
+            Assert.Equal(1, boxes)
+            Assert.True(start.Enabled)
+            ' Start gives up on a device that never answers OK; a read that fails once the device
+            ' is gone is shown, and the screen stops.
             Dim ports = Member(Of CtlComboBox)(form, "CCboPorts")
+            ports.SelectedValue = "/dev/ttyUSB8"
+            Dim watchdog = Task.Delay(8000).ContinueWith(Sub(t) If Not other.HasExited Then other.Kill())
+            start.PerformClick()
+            other.Kill()
+            Assert.True(WaitFor(Function() boxes = 2, 3000))
+            Member(Of Button)(form, "BtnStop").PerformClick()
+            Assert.Equal(2, boxes)
+            Assert.True(start.Enabled)
+
             ports.SelectedValue = "/dev/ttyUSB9"
             Assert.Equal("Serial port (/dev/ttyUSB9)", ports.Text)
             Dim info = Member(Of CtlGPSInfo)(form, "CtlGPSInfo1")
@@ -54,7 +82,9 @@ Public Class FrmGPSTests
             Member(Of Button)(form, "BtnStart").PerformClick()
             Dim restarted = info.NSTime
             Assert.True(WaitFor(Function() info.NSTime > restarted, 5000))
-            Member(Of Button)(form, "BtnStop").PerformClick()
+            ' Closed while running: the port is let go.
+            form.Close()
+            Assert.False(Member(Of IO.Ports.SerialPort)(form, "m_SerialPort1").IsOpen)
         End Using
     End Sub
 End Class

@@ -409,7 +409,7 @@ Public Class FrmAid
         End If
 
         If CtlAids1.SelectedMac = aidInfo.MAC Then
-            CtlAid1.LoadStatus(aidInfo)
+            CtlAid1.Invoke(New MethodInvoker(Sub() CtlAid1.LoadStatus(aidInfo)))
         End If
 
 
@@ -442,14 +442,19 @@ Public Class FrmAid
                 Exit Sub
             End If
             Try
-                ' A new ClsAid is created on every connect. If setup throws, the button stays in
-                ' the connect state and the IP is not saved.
+                ' A new ClsAid is created on every connect. If setup throws, the error is logged and
+                ' shown, the helper released, the button stays in the connect state and the IP is
+                ' not saved.
                 m_Aid = New ClsAid
                 m_Aid.Init(G_LangWK)
                 m_Aid.AddUdpIP(CCboIPSelect.SelectedValue)
                 BtnIPSelect.Text = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmAid").GetUnit("BtnIPSelect").GetUnit("disconnect").GetText()
                 BtnIPSelect.Tag = BtnIPSelect.Text
             Catch ex As Exception
+                G_Log.WriteLog(System.Reflection.MethodBase.GetCurrentMethod().Name & " Exception:" & ex.Message)
+                If m_Aid IsNot Nothing Then m_Aid.Close()
+                m_Aid = Nothing
+                SysMsgBox(ex.Message, SysMsgBoxStyle.Information + SysMsgBoxStyle.OkOnly, Text)
                 Exit Sub
             End Try
 

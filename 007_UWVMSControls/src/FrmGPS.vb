@@ -31,6 +31,8 @@ Public Class FrmGPS
             ' Only ports whose device caption contains "(portname)" are listed; the caption is
             ' shown and the port name is the value.
             If queryCollection.Count > 0 Then CCboPorts.AddItem(queryCollection(0).GetPropertyValue("Caption").ToString, sPort, -1)
+            queryCollection.Dispose()
+            querySearch.Dispose()
         Next
         If CCboPorts.Items.Count > 0 Then
             ' An empty saved port name selects the first listed port.
@@ -55,8 +57,9 @@ Public Class FrmGPS
         ' The port is saved before opening, so it is remembered even if opening fails.
         SetConfigValue("PortName", CCboPorts.SelectedValue)
 
-        m_SerialPort1 = New SerialPort(CCboPorts.SelectedValue)
         Try
+            ' Made inside the Try: with no port chosen (a saved port that is gone) the name is empty.
+            m_SerialPort1 = New SerialPort(CCboPorts.SelectedValue)
             m_SerialPort1.Open()
         Catch ex As Exception
             MsgBox(ex.Message)
@@ -105,8 +108,13 @@ Public Class FrmGPS
         CtlGPSInfo1.Sats = m_GPS.GPSInfo.SatsUsed
         Application.DoEvents()
         ' RunWorkerCompleted restarts the worker, so DoWork runs again after each screen update
-        ' until a run is cancelled or GPSStop sets m_bw to Nothing.
-        If Not m_bw Is Nothing AndAlso e.Cancelled = False Then m_bw.RunWorkerAsync()
+        ' until a run is cancelled or fails, or GPSStop sets m_bw to Nothing. A failed read, such
+        ' as from a device that is gone, is shown and its port closed.
+        If e.Error IsNot Nothing Then
+            MsgBox(e.Error.Message)
+            m_SerialPort1.Close()
+        End If
+        If Not m_bw Is Nothing AndAlso e.Cancelled = False AndAlso e.Error Is Nothing Then m_bw.RunWorkerAsync()
     End Sub
 
     Private Sub BtnStop_Click(sender As Object, e As EventArgs) Handles BtnStop.Click
@@ -124,7 +132,7 @@ Public Class FrmGPS
     ''' Sends the module set-up commands in order, pausing 50 ms after each and discarding the
     ''' reply; only the reply to the final AT+CGPS=1 is checked.
     ''' </summary>
-    Private Sub GPSStart()
+    Private Sub GPSStart(Optional ByVal tries As Integer = 1)
         Dim s$
         s = m_SerialPort1.ReadExisting
         m_SerialPort1.WriteLine("AT+CGPS=0" & vbCrLf)
@@ -142,9 +150,9 @@ Public Class FrmGPS
         m_SerialPort1.WriteLine("AT+CGPS=1" & vbCrLf)
         Thread.Sleep(50)
         s = m_SerialPort1.ReadExisting
-        ' Without "OK", the whole sequence is sent again.
-        If InStr(UCase(s), "OK") <= 0 Then
-            GPSStart()
+        ' Without "OK", the whole sequence is sent again, three times in all.
+        If InStr(UCase(s), "OK") <= 0 AndAlso tries < 3 Then
+            GPSStart(tries + 1)
             Exit Sub
         End If
     End Sub
@@ -184,9 +192,10 @@ Public Class FrmGPS
     End Sub
 
     ''' <summary>
-    ''' Stops the module and the worker before the form closes.
+    ''' Stops the module and the worker and closes the port before the form closes.
     ''' </summary>
     Private Sub FrmGPS_Closing(sender As Object, e As CancelEventArgs) Handles Me.Closing
         GPSStop()
+        If Not m_SerialPort1 Is Nothing AndAlso m_SerialPort1.IsOpen Then m_SerialPort1.Close()
     End Sub
 End Class

@@ -1,11 +1,13 @@
 ' Stand-in for the framework's System.Management (WMI), which Mono does not implement. It has only
 ' what FrmGPS calls: a Win32_PnPEntity query by caption, answered from the serial ports this
-' machine has (SerialPort.GetPortNames), each with the caption "Serial port (<name>)".
+' machine has (SerialPort.GetPortNames), each with the caption "Serial port (<name>)", and Dispose
+' (nothing to release here).
 Imports System.IO.Ports
 Imports System.Text.RegularExpressions
 
 Namespace System.Management
     Public Class ManagementObjectSearcher
+        Implements IDisposable
         Private ReadOnly m_Query As String
 
         Public Sub New(ByVal scope As String, ByVal queryString As String)
@@ -26,10 +28,17 @@ Namespace System.Management
             Next
             Return found
         End Function
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObjectCollection
         Inherits Collections.Generic.List(Of ManagementObject)
+        Implements IDisposable
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class ManagementObject
