@@ -53,7 +53,7 @@ Public Class FrmGPSTests
             ' is gone is shown, and the screen stops.
             Dim ports = Member(Of CtlComboBox)(form, "CCboPorts")
             ports.SelectedValue = "/dev/ttyUSB8"
-            Dim watchdog = Task.Delay(8000).ContinueWith(Sub(t) If Not other.HasExited Then other.Kill())
+            Task.Delay(8000).ContinueWith(Sub(t) If Not other.HasExited Then other.Kill())
             start.PerformClick()
             other.Kill()
             Assert.True(WaitFor(Function() boxes = 2, 3000))

@@ -205,8 +205,9 @@ Public Class ClsTcpClient
                     If ans.Substring(16, 2) = "02" Then
                         '送EOT後,接收串流數據
                         Do
-                            ' Each frame is read whole even when it arrives in parts: the 30-byte head, then a
-                            ' data packet's payload. Fewer bytes mean the host closed the connection.
+                            ' Each frame is read whole even when it arrives in parts: the 30-byte
+                            ' head, then a data packet's payload. Fewer bytes mean the host closed
+                            ' the connection.
                             Dim reader As New IO.BinaryReader(m_Tcp.GetStream())
                             snd = reader.ReadBytes(30)
                             If snd.Length = 30 AndAlso Encoding.UTF8.GetString(snd, 16, 2) = "00" Then snd = snd.Concat(reader.ReadBytes(dataLen)).ToArray()

@@ -26,7 +26,7 @@ Public Class FrmMsgBox
     ' Only the button part of the style (its low three bits) is matched, so an icon added to it
     ' changes nothing: OkOnly and OkCancel show OK, YesNo and YesNoCancel show Yes and No.
     Select Case style And CType(7, SysMsgBoxStyle)
-      Case SysMsgBoxStyle.OkOnly, SysMsgBoxStyle.OkCancel, SysMsgBoxStyle.Information
+      Case SysMsgBoxStyle.OkOnly, SysMsgBoxStyle.OkCancel
         BtnOK.Visible = True
       Case SysMsgBoxStyle.YesNo, SysMsgBoxStyle.YesNoCancel
         PlYesNo.Visible = True
