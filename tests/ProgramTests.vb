@@ -9,7 +9,7 @@ Imports Xunit
 Public Class ProgramTests
     Implements IDisposable
 
-    Private Shared ReadOnly ProgramDir As String = IO.Path.GetFullPath(IO.Path.Combine(OutDir, "..", "..", "..", "007_UWVMSControls", "src", "bin", "Debug"))
+    Private Shared ReadOnly ProgramDir As String = IO.Path.GetFullPath(IO.Path.Combine(OutDir, "..", "..", "..", "UWVMSControls", "bin", "Debug"))
     Private ReadOnly m_Dir As String = IO.Path.Combine(IO.Path.GetTempPath(), "uwvms-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_Started As New List(Of Process)
 
