@@ -134,7 +134,7 @@ Public Class ClsTcpClient
     ''' <summary>
     ''' Needs at least 30 bytes in data: the prefix, action code and two six-digit length fields.
     ''' </summary>
-    Private Function AnslysisPrefix(data() As Byte) As String
+    Private Function AnalysisPrefix(data() As Byte) As String
         Dim prefix(30 - 1) As Byte
         Buffer.BlockCopy(data, 0, prefix, 0, 30)
         Return Encoding.UTF8.GetString(prefix)
@@ -149,30 +149,28 @@ Public Class ClsTcpClient
         ' One prefix per exchange, reused in every frame including the data packets.
         m_Prefix = GenPrefix(Now)
 
-        Encoding.UTF8.GetBytes(m_Prefix)
-
         ' ENQ frame: 16-char prefix, "05", 12 zeros, command as two hex digits (CMD_FILE gives
         ' "02"), 32 bytes in all.
-        Dim snd() As Byte = Encoding.UTF8.GetBytes(m_Prefix & "05" & "".PadLeft(12, "0") & Hex(CByte(cmd)).PadLeft(2, "0"))
+        Dim snd() As Byte = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_ENQ & "".PadLeft(12, "0") & Hex(CByte(cmd)).PadLeft(2, "0"))
         '送工作站封包
         m_Tcp.Client.Send(snd)
         '等待回應
         Receive(snd)
 
-        Dim ans As String = AnslysisPrefix(snd)
+        Dim ans As String = AnalysisPrefix(snd)
         ' Characters 16-17 hold the action code; this offset assumes a two-character header,
         ' making the prefix 16 characters.
-        If ans.Substring(16, 2) = "06" Then
+        If ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = NET_ACT_ACK Then
 
             '送 HOST STX
-            snd = Encoding.UTF8.GetBytes(m_Prefix & "02" & "".PadLeft(12, "0"))
+            snd = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_STX & "".PadLeft(12, "0"))
             '送封包
             m_Tcp.Client.Send(snd)
             ' The reply is read into the 30-byte STX frame, so at most 30 bytes are taken.
             Receive(snd) 'STX res
 
-            ans = AnslysisPrefix(snd)
-            If ans.Substring(16, 2) = "06" Then
+            ans = AnalysisPrefix(snd)
+            If ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = NET_ACT_ACK Then
                 '送資料封包
                 Dim pkgs As Dictionary(Of Integer, Byte()) = GenDataUnits(data)
 
@@ -182,27 +180,27 @@ Public Class ClsTcpClient
                 Next
 
                 '送 HOST EOT
-                snd = Encoding.UTF8.GetBytes(m_Prefix & "04" & "".PadLeft(12, "0"))
+                snd = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_EOT & "".PadLeft(12, "0"))
                 '送封包
                 m_Tcp.Client.Send(snd)
                 Receive(snd)
 
-                ans = AnslysisPrefix(snd)
+                ans = AnalysisPrefix(snd)
                 ' After EOT the host answers ENQ when it has data to return.
-                If ans.Substring(16, 2) = "05" Then
+                If ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = NET_ACT_ENQ Then
                     '接收&返回數據
-                    Dim dataLen As Integer = 1024 - 30
-                    Dim buffert() As Byte = Nothing
+                    Dim dataLen As Integer = NET_MSG_BUFF_SIZE - 30
+                    Dim received() As Byte = Nothing
 
                     '送 ACK
-                    snd = Encoding.UTF8.GetBytes(m_Prefix & "06" & "".PadLeft(12, "0"))
+                    snd = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_ACK & "".PadLeft(12, "0"))
                     '送EOT返回二進制流數據
                     '送封包
                     m_Tcp.Client.Send(snd)
                     Receive(snd) 'STX res
 
-                    ans = AnslysisPrefix(snd)
-                    If ans.Substring(16, 2) = "02" Then
+                    ans = AnalysisPrefix(snd)
+                    If ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = NET_ACT_STX Then
                         '送EOT後,接收串流數據
                         Do
                             ' Each frame is read whole even when it arrives in parts: the 30-byte
@@ -210,28 +208,28 @@ Public Class ClsTcpClient
                             ' the connection.
                             Dim reader As New IO.BinaryReader(m_Tcp.GetStream())
                             snd = reader.ReadBytes(30)
-                            If snd.Length = 30 AndAlso Encoding.UTF8.GetString(snd, 16, 2) = "00" Then snd = snd.Concat(reader.ReadBytes(dataLen)).ToArray()
-                            If snd.Length <> 30 AndAlso snd.Length <> 1024 Then Exit Do
+                            If snd.Length = 30 AndAlso Encoding.UTF8.GetString(snd, NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = "00" Then snd = snd.Concat(reader.ReadBytes(dataLen)).ToArray()
+                            If snd.Length <> 30 AndAlso snd.Length <> NET_MSG_BUFF_SIZE Then Exit Do
 
-                            ans = AnslysisPrefix(snd) '封包前段為回應封包前段
+                            ans = AnalysisPrefix(snd) '封包前段為回應封包前段
                             ' Codes other than "00" and "04" are ignored and the loop waits for
                             ' the next packet.
-                            If ans.Substring(16, 2) = "00" Then
-                                If buffert Is Nothing Then
-                                    ReDim buffert(dataLen - 1)
+                            If ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = "00" Then
+                                If received Is Nothing Then
+                                    ReDim received(dataLen - 1)
                                 Else
-                                    ReDim Preserve buffert(buffert.Length + dataLen - 1)
+                                    ReDim Preserve received(received.Length + dataLen - 1)
                                 End If
                                 ' Payload starts at byte 30; whole 994-byte units are appended, so
                                 ' the result length is a multiple of 994 and includes the last
                                 ' packet's zero padding.
-                                Buffer.BlockCopy(snd, 1024 - dataLen, buffert, buffert.Length - dataLen, dataLen)
+                                Buffer.BlockCopy(snd, NET_MSG_BUFF_SIZE - dataLen, received, received.Length - dataLen, dataLen)
                                 '送 ACK
-                                snd = Text.Encoding.UTF8.GetBytes(m_Prefix & "06" & "".PadLeft(12, "0"))
+                                snd = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_ACK & "".PadLeft(12, "0"))
                                 '送封包
                                 m_Tcp.Client.Send(snd)
-                            ElseIf ans.Substring(16, 2) = "04" Then '送EOT則跳出迴圈
-                                rcvbuffer = buffert
+                            ElseIf ans.Substring(NET_MSG_PREFIX_LEN, NET_MSG_ACT_LEN) = NET_ACT_EOT Then '送EOT則跳出迴圈
+                                rcvbuffer = received
                                 Exit Do
                             End If
                         Loop
@@ -239,7 +237,7 @@ Public Class ClsTcpClient
                 End If
 
                 '送 HOST EOT
-                snd = Encoding.UTF8.GetBytes(m_Prefix & "04" & "".PadLeft(12, "0"))
+                snd = Encoding.UTF8.GetBytes(m_Prefix & NET_ACT_EOT & "".PadLeft(12, "0"))
                 '送封包
                 m_Tcp.Client.Send(snd)
 
@@ -256,7 +254,7 @@ Public Class ClsTcpClient
     ''' above FFFFFF do not fit six digits.
     ''' </summary>
     Private Function GenDataUnits(data() As Byte) As Dictionary(Of Integer, Byte())
-        Dim dataLen As Integer = 1024 - 30
+        Dim dataLen As Integer = NET_MSG_BUFF_SIZE - 30
         Dim pkg() As Byte
 
         Dim pkgs As New Dictionary(Of Integer, Byte())
@@ -268,16 +266,15 @@ Public Class ClsTcpClient
 
         '收集資料結構
         Do Until offset >= data.Length
-            ReDim pkg(1024 - 1)
-            Dim tmp As Byte() = Encoding.UTF8.GetBytes(pre)
-            tmp.CopyTo(pkg, 0)
+            ReDim pkg(NET_MSG_BUFF_SIZE - 1)
+            Encoding.UTF8.GetBytes(pre).CopyTo(pkg, 0)
             If offset + dataLen < data.Length Then
                 Encoding.UTF8.GetBytes(Hex(offset + dataLen).PadLeft(6, "0")).CopyTo(pkg, 24)
-                System.Buffer.BlockCopy(data, offset, pkg, 30, dataLen)
+                Buffer.BlockCopy(data, offset, pkg, 30, dataLen)
                 offset += dataLen
             Else
                 Encoding.UTF8.GetBytes(Hex(dl).PadLeft(6, "0")).CopyTo(pkg, 24)
-                System.Buffer.BlockCopy(data, offset, pkg, 30, dl - offset)
+                Buffer.BlockCopy(data, offset, pkg, 30, dl - offset)
                 offset = dl
             End If
             ' Keys run 0 to n-1 in order, which CustomSend relies on to send by index.
@@ -289,17 +286,15 @@ Public Class ClsTcpClient
 
     Private Function GenPrefix(time As Date) As String
 
-        Dim sd As Long = DateDiff(DateInterval.Day, New Date(2000, 1, 1), time)
-        Dim sm As Long = time.Hour * 3600 + time.Minute * 60 + time.Second
+        Dim days As Long = DateDiff(DateInterval.Day, New Date(2000, 1, 1), time)
+        Dim seconds As Long = time.Hour * 3600 + time.Minute * 60 + time.Second
         Dim rnds() As Integer = Nothing
         Dim checksum As String = GenChecksum(time, rnds)
 
         ' Header, days since the base date and seconds of day as five hex digits each, checksum as
         ' two, then each random value as one hex digit. Example: 13:42:08 is 49328 seconds,
         ' "0C0B0".
-        Dim prefix As String = m_PrefixHeader & Hex(sd).PadLeft(5, "0") & Hex(sm).PadLeft(5, "0") & checksum & Hex(rnds(0)) & Hex(rnds(1))
-
-        Return prefix
+        Return m_PrefixHeader & Hex(days).PadLeft(5, "0") & Hex(seconds).PadLeft(5, "0") & checksum & Hex(rnds(0)) & Hex(rnds(1))
 
     End Function
     ''' <summary>

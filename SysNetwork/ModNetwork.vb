@@ -83,8 +83,7 @@ Public Module ModNetwork
     End Sub
 
     Public Function StringToBytes(ByVal msg As String) As Byte()
-        Dim bytes() As Byte = Text.Encoding.UTF8.GetBytes(msg)
-        Return bytes
+        Return Text.Encoding.UTF8.GetBytes(msg)
     End Function
     Public Function BytesToString(ByVal bytes() As Byte) As String
         Dim msg As String = Text.Encoding.UTF8.GetString(bytes)
@@ -114,11 +113,7 @@ Public Module ModNetwork
             ' Any exception, such as an unresolvable name, also returns False, so False does not
             ' tell an offline device from a bad address.
             Dim reply As PingReply = pingSender.Send(deviceIP, timeout, buffer, options)
-            If reply.Status = IPStatus.Success Then
-                Return True
-            Else
-                Return False
-            End If
+            Return reply.Status = IPStatus.Success
         Catch ex As Exception
             Return False
         Finally
