@@ -170,7 +170,7 @@ Public Class ClsUtility
             Dim ss As String = Mid(value, 5, 2)
             Dim str = "1900-01-01" + " " + HH + ":" + mm + ":" + ss
             If IsDate(str) Then
-                Return CDate("1900-01-01" + " " + HH + ":" + mm + ":" + ss)
+                Return CDate(str)
             Else
                 Return Nothing
             End If
@@ -438,11 +438,9 @@ Public Class ClsUtility
 
     Public Shared Sub IntPtrToIntPtr(ByVal ptr1 As IntPtr, ByVal ptr2 As IntPtr, ByVal length As Integer)
         Dim len As Integer
-        Dim watch As New Stopwatch()
         Dim work As Integer = 4
 
         len = length \ work
-        watch.Start()
 
         ' The copy is split into 4 chunks that run concurrently in no fixed order, so the source
         ' and destination ranges must not overlap. The last chunk also takes the remainder. For
@@ -454,18 +452,15 @@ Public Class ClsUtility
                                       CopyMemory(ptr2 + (m * len), ptr1 + (m * len), len)
                                   End If
                               End Sub)
-        watch.Stop()
     End Sub
 
     Public Shared Function IntPtrToByteArray(ByVal ptr As IntPtr, ByVal length As Integer) As Byte()
         Dim len As Integer
         Dim buffer As Byte()
-        Dim watch As New Stopwatch()
         Dim work As Integer = 4
 
         ReDim buffer(length - 1)
         len = length \ work
-        watch.Start()
 
         ' This uses the same 4-way split as IntPtrToIntPtr, with the last chunk taking the
         ' remainder. Each chunk writes only its own slice of buffer, so the tasks never touch the
@@ -477,13 +472,10 @@ Public Class ClsUtility
                                       Marshal.Copy(ptr + (m * len), buffer, m * len, len)
                                   End If
                               End Sub)
-        watch.Stop()
         Return buffer
     End Function
 
     Public Shared Function IsMemoryAvailable(ByVal memorySize As Long) As Boolean
-        Dim watch As New Stopwatch()
-        watch.Start()
         Dim ramCounter As PerformanceCounter = New PerformanceCounter("Memory", "Available MBytes")
         Dim availableRam As Single = ramCounter.NextValue()
         ramCounter.Dispose()

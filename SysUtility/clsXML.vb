@@ -30,8 +30,8 @@ Public Class clsXML
     ''' </summary>
     Public Sub CreateXML(ByVal xmlFileName As String, ByVal rootName As String)
         Try
-            Dim DebugPath As String = StartupPath + "\Data\XML"
-            If Not Directory.Exists(DebugPath) Then Directory.CreateDirectory(DebugPath)
+            Dim dataPath As String = StartupPath + "\Data\XML"
+            If Not Directory.Exists(dataPath) Then Directory.CreateDirectory(dataPath)
             Dim sw As New XmlTextWriter(xmlFileName, System.Text.Encoding.GetEncoding("utf-8"))
             sw.Formatting = Formatting.Indented
             sw.WriteRaw("<?xml version=""1.0"" encoding=""utf-8"" ?>")

@@ -49,10 +49,7 @@ Public Module modUtility
         ' Input is trimmed, then hashed as UTF-16LE bytes, so "abc" and " abc " give the same
         ' hash. The 16-byte digest becomes 32 uppercase hex digits once the dashes are removed.
         byteHash = md5Provider.ComputeHash((New UnicodeEncoding).GetBytes(Trim(str)))
-        Dim returnValue As String
-        returnValue = BitConverter.ToString(byteHash)
-        returnValue = returnValue.Replace("-", "")
-        Return returnValue
+        Return BitConverter.ToString(byteHash).Replace("-", "")
     End Function
 
     ''' <summary>
@@ -62,8 +59,7 @@ Public Module modUtility
     Public Function GetFileDirectory(filepath As String) As String
         If ExistsFile(filepath) Then
             Dim part1 As String() = filepath.Split("\"c)
-            Dim rs As String = filepath.Substring(0, filepath.Length - part1(part1.Length - 1).Length)
-            Return rs
+            Return filepath.Substring(0, filepath.Length - part1(part1.Length - 1).Length)
         Else
             Return filepath
         End If
@@ -121,11 +117,7 @@ Public Module modUtility
         ' 应用访问规则
         directoryInfo.SetAccessControl(directorySecurity)
         Console.WriteLine(String.Format("目录已创建并设置权限：{0}", dirpath))
-        If ExistsDirectory(dirpath) Then
-            Return True
-        Else
-            Return False
-        End If
+        Return ExistsDirectory(dirpath)
     End Function
 
     Public Sub WriteToFile(filepath As String, content As String)
@@ -212,8 +204,6 @@ Public Module modUtility
     ''' </summary>
     Function GetAvailableToCallerSize(strRootPathName As String)
 
-        Dim strReturnValue As Long
-
         Dim curBytesAvailableToCaller As Long = 0
         Dim curTotalNumberOfBytes As Long = 0
         Dim curTotalNumberOfFreeBytes As Long = 0
@@ -221,9 +211,7 @@ Public Module modUtility
         If GetDiskFreeSpaceEx(strRootPathName, curBytesAvailableToCaller,
                               curTotalNumberOfBytes, curTotalNumberOfFreeBytes) Then
 
-            strReturnValue = curBytesAvailableToCaller
-
-            Return strReturnValue
+            Return curBytesAvailableToCaller
         Else
 
             Throw New Exception("Unable to get available to caller size.")
