@@ -228,7 +228,7 @@ Public Class ClsDBWorker
             sqlwhere = "1=1"
 
             Dim saveRow As DataRow = row.Table.NewRow()
-            Dim chgflag As Boolean = False
+            Dim changed As Boolean = False
 
             ' The current values are copied first, because RejectChanges next turns the row back
             ' into its original values.
@@ -246,14 +246,14 @@ Public Class ClsDBWorker
                             ' A changed key is both matched by its original value in WHERE and set
                             ' to its new value.
                             If Not saveRow.Item(col.ColumnName) = row.Item(col.ColumnName) Then
-                                chgflag = True
+                                changed = True
                                 sql &= QuoteName(col.ColumnName) & "=" & AddParameter(cmd, saveRow.Item(col.ColumnName).ToString()) & ","
                                 row.Item(col.ColumnName) = saveRow.Item(col.ColumnName)
                             End If
                         Case Else
                             sqlwhere &= " and " & QuoteName(col.ColumnName) & "=" & AddParameter(cmd, row.Item(col.ColumnName))
                             If Not saveRow.Item(col.ColumnName) = row.Item(col.ColumnName) Then
-                                chgflag = True
+                                changed = True
                                 sql &= QuoteName(col.ColumnName) & "=" & AddParameter(cmd, saveRow.Item(col.ColumnName)) & ","
                                 row.Item(col.ColumnName) = saveRow.Item(col.ColumnName)
                             End If
@@ -278,13 +278,13 @@ Public Class ClsDBWorker
                     Select Case col.DataType
                         Case GetType(System.String)
                             If Not newval = orgval Then
-                                chgflag = True
+                                changed = True
                                 sql &= QuoteName(col.ColumnName) & "=" & AddParameter(cmd, saveRow.Item(col.ColumnName).ToString()) & ","
                                 row.Item(col.ColumnName) = saveRow.Item(col.ColumnName)
                             End If
                         Case Else
                             If Not newval = orgval Then
-                                chgflag = True
+                                changed = True
                                 sql &= QuoteName(col.ColumnName) & "=" & AddParameter(cmd, saveRow.Item(col.ColumnName)) & ","
                                 row.Item(col.ColumnName) = saveRow.Item(col.ColumnName)
                             End If
@@ -293,7 +293,7 @@ Public Class ClsDBWorker
             Next
 
             ' If nothing differs, no statement is sent and True is still returned.
-            If chgflag Then
+            If changed Then
                 ' Replaces the trailing comma, e.g. update "T" set "B"=@p1 where 1=1 and "A"=@p0.
                 sql = sql.Substring(0, sql.Length - 1) & " where "
                 sql &= sqlwhere

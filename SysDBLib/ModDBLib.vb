@@ -98,9 +98,7 @@ Public Module ModDBLib
 
 				' Only the first table is returned. Input that yields no table throws here and
 				' ends as Nothing.
-				Dim dt As DataTable = ds.Tables(0)
-
-				Return dt
+				Return ds.Tables(0)
 			Catch ex As Exception
 				Return Nothing
 			Finally
@@ -206,9 +204,7 @@ Public Module ModDBLib
 		For Each dt As DataTable In ds.Tables
 			data(dt.TableName) = dt.AsEnumerable().Select(Function(row) dt.Columns.Cast(Of DataColumn)().ToDictionary(Function(col) col.ColumnName, Function(col) row(col))).ToList()
 		Next
-		Dim json As String = JsonSerializer.Serialize(data, options)
-
-		Return json
+		Return JsonSerializer.Serialize(data, options)
 	End Function
 
 	''' <summary>
@@ -229,19 +225,19 @@ Public Module ModDBLib
 				' Distinct drops duplicate lines from the result.
 				Dim myQuery As String = ("SELECT Distinct * FROM " & myFile.Name)
 
-				Dim myconnt As New OleDbConnection(connStr)
-				myconnt.Open()
-				Dim myCommand As New OleDbCommand(myQuery, myconnt)
+				Dim myConnection As New OleDbConnection(connStr)
+				myConnection.Open()
+				Dim myCommand As New OleDbCommand(myQuery, myConnection)
 
 				Dim myAdapter As New OleDbDataAdapter()
-				Dim mydataset As New DataTable
+				Dim myTable As New DataTable
 
 				myAdapter.SelectCommand = myCommand
-				myAdapter.Fill(mydataset)
+				myAdapter.Fill(myTable)
 
-				myconnt.Close()
+				myConnection.Close()
 
-				dt = mydataset
+				dt = myTable
 			Else
 				' A missing file and any read error both return Nothing.
 				dt = Nothing
