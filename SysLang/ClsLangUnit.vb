@@ -24,10 +24,10 @@ Public Class ClsLangUnit
         Get
             Dim drs() = G_DTUnits.Select(ModLang.UnitColumnsEnum.unit_id.ToString & "=" & ParentUnitID)
             If drs.Count > 0 Then
-                Dim puclass As New ClsLangUnit
+                Dim parent As New ClsLangUnit
                 ' The returned instance has no FullUnitName.
-                puclass.UnitID = drs(0)(ModLang.UnitColumnsEnum.unit_id.ToString)
-                Return puclass
+                parent.UnitID = drs(0)(ModLang.UnitColumnsEnum.unit_id.ToString)
+                Return parent
             End If
             Return Nothing
         End Get
@@ -74,25 +74,25 @@ Public Class ClsLangUnit
         Dim retlst As New Collections.ObjectModel.Collection(Of ClsLangUnit)
         Dim drs() = G_DTUnits.Select(ModLang.UnitColumnsEnum.parent_unit_id.ToString & "=" & UnitID)
         For Each dr In drs
-            Dim newClass As New ClsLangUnit
-            newClass.UnitID = dr(ModLang.UnitColumnsEnum.unit_id.ToString)
-            retlst.Add(newClass)
+            Dim newUnit As New ClsLangUnit
+            newUnit.UnitID = dr(ModLang.UnitColumnsEnum.unit_id.ToString)
+            retlst.Add(newUnit)
         Next
         Return retlst
     End Function
     Public Function GetUnit(unitName As String) As ClsLangUnit
-        Dim concated As String = FullUnitName & "\" & unitName
-        If G_DicUnits.ContainsKey(concated) Then
-            Return G_DicUnits(concated)
+        Dim fullName As String = FullUnitName & "\" & unitName
+        If G_DicUnits.ContainsKey(fullName) Then
+            Return G_DicUnits(fullName)
         Else
             ' The name is uppercased before matching the table, but the cache key above uses it as
             ' given. Found units are not added to G_DicUnits here.
             Dim drs() = G_DTUnits.Select(ModLang.UnitColumnsEnum.unit_name.ToString & "='" & Replace(UCase(unitName), "'", "''") & "' and " & ModLang.UnitColumnsEnum.parent_unit_id.ToString & "=" & UnitID)
             If drs.Count > 0 Then
-                Dim newClass As New ClsLangUnit
-                newClass.UnitID = drs(0)(ModLang.UnitColumnsEnum.unit_id.ToString)
-                newClass.FullUnitName = concated
-                Return newClass
+                Dim newUnit As New ClsLangUnit
+                newUnit.UnitID = drs(0)(ModLang.UnitColumnsEnum.unit_id.ToString)
+                newUnit.FullUnitName = fullName
+                Return newUnit
             End If
             Return Nothing
         End If
@@ -112,20 +112,19 @@ Public Class ClsLangUnit
         End While
         ' Returns Nothing when this unit already has a child of that name.
         If Not ContainsUnitName(UnitID, unitName) Then
-            Dim newClass As New ClsLangUnit
+            Dim newUnit As New ClsLangUnit
             Dim drnew As DataRow = G_DTUnits.NewRow
             drnew(ModLang.UnitColumnsEnum.unit_id.ToString) = newUnitID
             drnew(ModLang.UnitColumnsEnum.unit_name.ToString) = unitName
             drnew(ModLang.UnitColumnsEnum.parent_unit_id.ToString) = UnitID
             G_DTUnits.Rows.Add(drnew)
-            newClass.UnitID = newUnitID
-            Return newClass
+            newUnit.UnitID = newUnitID
+            Return newUnit
         Else
             Return Nothing
         End If
     End Function
     Public Function AddUnit() As ClsLangUnit
-        Dim newClass As New ClsLangUnit
         ' Tries "UnitName", then "UnitName1", "UnitName2", and so on among this unit's children.
         Dim defaultName As String = "UnitName"
         Dim idx As Integer = 0
