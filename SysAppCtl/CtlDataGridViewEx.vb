@@ -143,7 +143,7 @@ Public Class CtlDataGridViewEx
     End Sub
 
     '顯示輸入欄位
-    Public Sub DisplayInput(ByVal r As Integer, ByVal c As Integer, Optional ByVal anyfristdisp As Boolean = False)
+    Public Sub DisplayInput(ByVal r As Integer, ByVal c As Integer, Optional ByVal tryNextColumns As Boolean = False)
         ' An editor lost focus within the last tick, so its pending commit runs before a new cell
         ' is opened.
         If m_Timer.Enabled Then
@@ -153,10 +153,10 @@ Public Class CtlDataGridViewEx
         ' InputCancel and the time editor's LostFocus attach this handler again.
         RemoveHandler LostFocus, AddressOf CtlDataGridViewEx_LostFocus
         ' Columns are matched by type name, compared without case. A column of another type skips
-        ' straight to the anyfristdisp branch.
+        ' straight to the tryNextColumns branch.
         If Me.AllowDisplayInput AndAlso 0 <= c AndAlso c <= Me.Columns.Count - 1 AndAlso UCase(Me.Columns(c).GetType.Name) = UCase("DataGridViewColumnEx") Then
-            Dim eco As DataGridViewColumnEx = Me.Columns(c)
-            If 0 <= r AndAlso eco.AllowDisplayInput Then
+            Dim column As DataGridViewColumnEx = Me.Columns(c)
+            If 0 <= r AndAlso column.AllowDisplayInput Then
                 ' Scrolls when the row is above or below the visible area.
                 If r < Me.FirstDisplayedScrollingRowIndex OrElse r >= Me.FirstDisplayedScrollingRowIndex + Me.DisplayedRowCount(False) Then
                     Me.FirstDisplayedScrollingRowIndex = r
@@ -180,7 +180,7 @@ Public Class CtlDataGridViewEx
                 m_BtnOK.Visible = False
                 m_BtnOK.Tag = Nothing
                 m_BtnCancel.Tag = Nothing
-                Select Case eco.InputMode
+                Select Case column.InputMode
                     Case DataGridViewColumnEx.InputModeEnum.TextBox
                         ' Detached so that moving and focusing the text editor below does not
                         ' start the commit timer. m_TxtInput_VisibleChanged attaches it again, once:
@@ -188,7 +188,7 @@ Public Class CtlDataGridViewEx
                         ' commit left the timer running.
                         RemoveHandler m_TxtInput.LostFocus, AddressOf m_TxtInput_LostFocus
                         m_TxtInput.Tag = cell
-                        Select Case eco.TextAlignment
+                        Select Case column.TextAlignment
                             Case DataGridViewContentAlignment.TopRight, _
                             DataGridViewContentAlignment.MiddleRight, _
                             DataGridViewContentAlignment.BottomRight
@@ -200,8 +200,8 @@ Public Class CtlDataGridViewEx
                             Case Else
                                 m_TxtInput.TextAlign = HorizontalAlignment.Left
                         End Select
-                        m_TxtInput.TextFormat = eco.TextFormat
-                        m_TxtInput.Decimals = eco.Decimals
+                        m_TxtInput.TextFormat = column.TextFormat
+                        m_TxtInput.Decimals = column.Decimals
                         m_TxtInput.Left = Me.GetCellDisplayRectangle(c, r, False).X
                         m_TxtInput.Top = Me.GetCellDisplayRectangle(c, r, False).Y
                         m_TxtInput.Width = Me.Columns(c).Width
@@ -216,7 +216,7 @@ Public Class CtlDataGridViewEx
                         m_TxtInput.Focus()
                     Case DataGridViewColumnEx.InputModeEnum.ComboBox
                         ' The list is refilled from the column's table on every open.
-                        m_CboInput.FillData(eco.DataTable, eco.TextField, eco.ValueField)
+                        m_CboInput.FillData(column.DataTable, column.TextField, column.ValueField)
                         m_CboInput.Tag = cell
                         m_CboInput.Left = Me.GetCellDisplayRectangle(c, r, False).X
                         m_CboInput.Top = Me.GetCellDisplayRectangle(c, r, False).Y
@@ -238,7 +238,7 @@ Public Class CtlDataGridViewEx
                         m_DtDateInput.Tag = cell
                         m_DtDateInput.Left = Me.GetCellDisplayRectangle(c, r, False).X
                         m_DtDateInput.Top = Me.GetCellDisplayRectangle(c, r, False).Y
-                        If eco.InputMode = DataGridViewColumnEx.InputModeEnum.DateTimeBox Then
+                        If column.InputMode = DataGridViewColumnEx.InputModeEnum.DateTimeBox Then
                             m_DtDateInput.DateTimeStyle = CtlDateTimeBox.DateTimeStyleEnum.DateTime
                             ' Date and time need more room, so the editor gets twice the column
                             ' width.
@@ -286,7 +286,7 @@ Public Class CtlDataGridViewEx
                     Case DataGridViewColumnEx.InputModeEnum.CheckBox
                         RemoveHandler m_ChkInput.CheckedChanged, AddressOf m_ChkInput_CheckedChanged
                         m_ChkInput.Tag = cell
-                        Select Case eco.TextAlignment
+                        Select Case column.TextAlignment
                             Case DataGridViewContentAlignment.TopRight, _
                             DataGridViewContentAlignment.MiddleRight, _
                             DataGridViewContentAlignment.BottomRight
@@ -320,9 +320,9 @@ Public Class CtlDataGridViewEx
         Else
             ' Only a column that is not of the extended type, or is out of range, moves on to the
             ' right. An extended column with AllowDisplayInput off stops here.
-            If anyfristdisp Then
+            If tryNextColumns Then
                 If Me.Columns.Count > c + 1 Then
-                    DisplayInput(r, c + 1, anyfristdisp)
+                    DisplayInput(r, c + 1, tryNextColumns)
                 End If
             End If
         End If
@@ -335,7 +335,7 @@ Public Class CtlDataGridViewEx
         If e.KeyCode = Keys.Tab OrElse e.KeyCode = Keys.Enter Then
             Dim row As DataGridViewRow
             Dim cell As DataGridViewCell = sender.Tag
-            Dim tmpColumIndex As Integer = -1
+            Dim tmpColumnIndex As Integer = -1
             If sender Is m_TxtInput Then
                 ' The text is written before moving because DisplayInput saves the next cell's
                 ' value as the new original.
@@ -346,9 +346,9 @@ Public Class CtlDataGridViewEx
                 ' Finds the last editable column. If there is none, it stays -1 and the row-wrap
                 ' branch never runs.
                 For c As Integer = Me.Columns.Count - 1 To 0 Step -1
-                    Dim cols As DataGridViewColumn = Me.Columns(c)
-                    If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(cols, DataGridViewColumnEx).AllowEdit Then
-                        tmpColumIndex = cols.Index
+                    Dim column As DataGridViewColumn = Me.Columns(c)
+                    If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(column, DataGridViewColumnEx).AllowEdit Then
+                        tmpColumnIndex = column.Index
                         Exit For
                     End If
                 Next
@@ -356,7 +356,7 @@ Public Class CtlDataGridViewEx
                 ' From the last editable column, input goes to the first editable column of the
                 ' next row. On the last row it appends a row only if AllowUserToAddRows is set,
                 ' otherwise it wraps within the same row.
-                If cell.ColumnIndex = tmpColumIndex Then
+                If cell.ColumnIndex = tmpColumnIndex Then
                     If cell.RowIndex = Me.RowCount - 1 Then
                         If Me.AllowUserToAddRows Then
                             row = AddNewRow()
@@ -369,22 +369,22 @@ Public Class CtlDataGridViewEx
 
                     Dim tmpRowIndex As Integer = -1
                     For c As Integer = 0 To Me.Columns.Count - 1
-                        Dim cols As DataGridViewColumn = Me.Columns(c)
-                        If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(cols, DataGridViewColumnEx).AllowEdit Then
-                            tmpRowIndex = cols.Index
+                        Dim column As DataGridViewColumn = Me.Columns(c)
+                        If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(column, DataGridViewColumnEx).AllowEdit Then
+                            tmpRowIndex = column.Index
                             Exit For
                         End If
                     Next
 
                     cell = row.Cells(tmpRowIndex)
                 Else
-                    Dim cols As DataGridViewColumn = Me.Columns(cell.ColumnIndex)
+                    Dim column As DataGridViewColumn = Me.Columns(cell.ColumnIndex)
 
                     ' Next editable column to the right. If none is found, the same cell is
                     ' reopened.
                     For c As Integer = cell.ColumnIndex + 1 To Me.Columns.Count - 1
-                        cols = Me.Columns(c)
-                        If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(cols, DataGridViewColumnEx).AllowEdit Then
+                        column = Me.Columns(c)
+                        If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") AndAlso TryCast(column, DataGridViewColumnEx).AllowEdit Then
                             cell = Me.Rows(cell.RowIndex).Cells(c)
                             Exit For
                         End If
@@ -501,13 +501,13 @@ Public Class CtlDataGridViewEx
     ''' </summary>
     ''' <remarks></remarks>
     Public Function AddColumn(columnName As String, headerText As String) As DataGridViewColumnEx
-        Dim cols As New DataGridViewColumnEx
-        cols.Name = columnName
-        cols.HeaderText = headerText
+        Dim column As New DataGridViewColumnEx
+        column.Name = columnName
+        column.HeaderText = headerText
 
         ' Columns.Add returns the new index, which is used to hand back the added column.
-        Dim iRow As Integer = Me.Columns.Add(cols)
-        Return Me.Columns(iRow)
+        Dim index As Integer = Me.Columns.Add(column)
+        Return Me.Columns(index)
     End Function
 
     Public Function AddNewRow() As DataGridViewRow
@@ -518,15 +518,15 @@ Public Class CtlDataGridViewEx
 
         Dim tmpRowIndex As Integer
         For c As Integer = 0 To Me.Columns.Count - 1
-            Dim cols As DataGridViewColumn = Me.Columns(c)
-            If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") Then
-                If TryCast(cols, DataGridViewColumnEx).AllowEdit Then
-                    tmpRowIndex = cols.Index
+            Dim column As DataGridViewColumn = Me.Columns(c)
+            If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") Then
+                If TryCast(column, DataGridViewColumnEx).AllowEdit Then
+                    tmpRowIndex = column.Index
                 End If
 
-                If TryCast(cols, DataGridViewColumnEx).IsSerialNumber Then
+                If TryCast(column, DataGridViewColumnEx).IsSerialNumber Then
                     ' Serial numbers are 1-based. The row at index 4 gets 5.
-                    Me.Rows(iRow).Cells(cols.Name).Value = iRow + 1
+                    Me.Rows(iRow).Cells(column.Name).Value = iRow + 1
                 End If
             End If
         Next
@@ -539,14 +539,14 @@ Public Class CtlDataGridViewEx
         Dim dgvRow As DataGridViewRow = Me.Rows(rowIndex)
         Dim tmpRowIndex As Integer
         For c As Integer = 0 To Me.Columns.Count - 1
-            Dim cols As DataGridViewColumn = Me.Columns(c)
-            If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") Then
-                If TryCast(cols, DataGridViewColumnEx).AllowEdit Then
-                    tmpRowIndex = cols.Index
+            Dim column As DataGridViewColumn = Me.Columns(c)
+            If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") Then
+                If TryCast(column, DataGridViewColumnEx).AllowEdit Then
+                    tmpRowIndex = column.Index
                 End If
 
-                If TryCast(cols, DataGridViewColumnEx).IsSerialNumber Then
-                    Me.Rows(rowIndex).Cells(cols.Name).Value = rowIndex + 1
+                If TryCast(column, DataGridViewColumnEx).IsSerialNumber Then
+                    Me.Rows(rowIndex).Cells(column.Name).Value = rowIndex + 1
                 End If
             End If
         Next
@@ -569,10 +569,10 @@ Public Class CtlDataGridViewEx
 
             '重新設定序號
             For c As Integer = 0 To Me.Columns.Count - 1
-                Dim cols As DataGridViewColumn = Me.Columns(c)
-                If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") Then
-                    If TryCast(cols, DataGridViewColumnEx).IsSerialNumber Then
-                        serialnumberColName = cols.Name
+                Dim column As DataGridViewColumn = Me.Columns(c)
+                If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") Then
+                    If TryCast(column, DataGridViewColumnEx).IsSerialNumber Then
+                        serialnumberColName = column.Name
                     End If
                 End If
             Next
@@ -588,9 +588,9 @@ Public Class CtlDataGridViewEx
 
 #Region "DroppedDown"
     Public Sub SetDroppedDown(r As Integer, c As Integer, droppedDown As Boolean)
-        Dim cols As DataGridViewColumn = Me.Columns(c)
-        If UCase(cols.GetType.Name) = UCase("DataGridViewColumnEx") Then
-            If TryCast(cols, DataGridViewColumnEx).InputMode = DataGridViewColumnEx.InputModeEnum.ComboBox Then
+        Dim column As DataGridViewColumn = Me.Columns(c)
+        If UCase(column.GetType.Name) = UCase("DataGridViewColumnEx") Then
+            If TryCast(column, DataGridViewColumnEx).InputMode = DataGridViewColumnEx.InputModeEnum.ComboBox Then
                 ' DisplayInput has already opened the list, so this sets its final state.
                 DisplayInput(r, c)
                 m_CboInput.DroppedDown = droppedDown
@@ -601,8 +601,6 @@ Public Class CtlDataGridViewEx
 
 #Region "顯示輸入欄位"
     Private Sub m_TxtInput_GotFocus(sender As Object, e As EventArgs) Handles m_TxtInput.GotFocus
-        Dim aa As String
-        aa = "1"
     End Sub
 
     '輸入_只讀文字盒-離開焦點
@@ -699,9 +697,9 @@ Public Class CtlDataGridViewEx
         ' The date is written to the cell on every change, not at OK. This is why InputOK compares
         ' against the Tag saved at open and InputCancel restores both.
         Dim cell As DataGridViewCell = m_DtDateInput.Tag
-        Dim cols As DataGridViewColumnEx = CType(Me.Columns(cell.ColumnIndex), DataGridViewColumnEx)
+        Dim column As DataGridViewColumnEx = CType(Me.Columns(cell.ColumnIndex), DataGridViewColumnEx)
         cell.Tag = m_DtDateInput.Value
-        If cols.InputMode = DataGridViewColumnEx.InputModeEnum.DateBox Then
+        If column.InputMode = DataGridViewColumnEx.InputModeEnum.DateBox Then
             cell.Value = Date2yyyyMMddDisplay(m_DtDateInput.Value)
         Else
             cell.Value = Date2yyyyMMddHHmmssDisplay(m_DtDateInput.Value)
@@ -741,8 +739,8 @@ Public Class CtlDataGridViewEx
             cell.Value = m_CboInput.SelectedText
         ElseIf m_DtDateInput.Visible Then
             cell = m_DtDateInput.Tag
-            Dim cols As DataGridViewColumnEx = CType(Me.Columns(cell.ColumnIndex), DataGridViewColumnEx)
-            If cols.InputMode = DataGridViewColumnEx.InputModeEnum.DateBox Then
+            Dim column As DataGridViewColumnEx = CType(Me.Columns(cell.ColumnIndex), DataGridViewColumnEx)
+            If column.InputMode = DataGridViewColumnEx.InputModeEnum.DateBox Then
                 cell.Value = Format(m_DtDateInput.Value, "yyyy/MM/dd")
             Else
                 cell.Value = m_DtDateInput.Value
@@ -780,13 +778,13 @@ Public Class CtlDataGridViewEx
             Dim serialNumberTag As Object = cell.Tag
             If serialNumber IsNot Nothing AndAlso (serialNumber.GetType Is GetType(String) OrElse IsNumeric(serialNumber)) Then
                 If TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).InputMode = DataGridViewColumnEx.InputModeEnum.ComboBox Then
-                    Dim iCol As DataGridViewColumnEx = TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx)
+                    Dim column As DataGridViewColumnEx = TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx)
                     ' Quotes are doubled for the DataTable filter. For example, O'Neil becomes
                     ' ValueField='O''Neil'. With no match, the cell is left as it is.
-                    Dim dataRows() As DataRow = TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).DataTable.Select(iCol.ValueField & "='" & Replace(CStr(serialNumber), "'", "''") & "'")
+                    Dim dataRows() As DataRow = column.DataTable.Select(column.ValueField & "='" & Replace(CStr(serialNumber), "'", "''") & "'")
                     If dataRows.Length > 0 Then
-                        cell.Tag = dataRows(0).Item(iCol.ValueField)
-                        cell.Value = dataRows(0).Item(iCol.TextField)
+                        cell.Tag = dataRows(0).Item(column.ValueField)
+                        cell.Value = dataRows(0).Item(column.TextField)
                     End If
                 ElseIf TryCast(Me.Columns(e.ColumnIndex), DataGridViewColumnEx).InputMode = DataGridViewColumnEx.InputModeEnum.CheckBox Then
                     ' The numeric value 1 shows as checked, and every other number shows as

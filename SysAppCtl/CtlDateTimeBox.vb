@@ -146,13 +146,13 @@ Public Class CtlDateTimeBox
         End Get
     End Property
 
-    Dim m_DateTimeStyleEnum As DateTimeStyleEnum
+    Dim m_DateTimeStyle As DateTimeStyleEnum
     Public Property DateTimeStyle() As DateTimeStyleEnum
         Get
-            Return m_DateTimeStyleEnum
+            Return m_DateTimeStyle
         End Get
         Set(ByVal value As DateTimeStyleEnum)
-            m_DateTimeStyleEnum = value
+            m_DateTimeStyle = value
             SetSize()
             DateTimeChanged()
         End Set

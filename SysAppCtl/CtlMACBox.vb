@@ -123,11 +123,11 @@ Partial Public Class CtlMACBox
     End Sub
 
     Private Sub TxtMAC0_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TxtMAC5.KeyPress, TxtMAC4.KeyPress, TxtMAC3.KeyPress, TxtMAC2.KeyPress, TxtMAC1.KeyPress, TxtMAC0.KeyPress
-        Dim keyacii As Integer = Asc(e.KeyChar)
-        If keyacii = Keys.Enter Then
+        Dim keyAscii As Integer = Asc(e.KeyChar)
+        If keyAscii = Keys.Enter Then
             Dim obj As Control = Me.GetNextControl(TryCast(sender, TextBox), True)
             If obj.GetType Is GetType(TextBox) Then obj.Focus()
-        ElseIf (keyacii <= 47 OrElse keyacii >= 58) AndAlso (keyacii < 65 OrElse keyacii > 70) AndAlso (keyacii < 97 OrElse keyacii > 102) AndAlso keyacii <> 8 Then
+        ElseIf (keyAscii <= 47 OrElse keyAscii >= 58) AndAlso (keyAscii < 65 OrElse keyAscii > 70) AndAlso (keyAscii < 97 OrElse keyAscii > 102) AndAlso keyAscii <> 8 Then
             e.Handled = True
         End If
         ' Letters are upper-cased after the filter, so "a" is stored as "A".

@@ -33,7 +33,7 @@ Public Class FrmMsgBox
     End Select
   End Sub
 
-  Private Sub SetMsgBxoStyle()
+  Private Sub SetMsgBoxStyle()
   End Sub
 
   Public Sub SetLang()

@@ -115,16 +115,16 @@ Public Module ModAppCtl
   '++++++++++++++++++< >++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
 
   Public Function SysMsgBox(prompt As String, Optional Buttons As SysMsgBoxStyle = SysMsgBoxStyle.OkOnly, Optional title As String = "") As SysMsgBoxResult
-    Dim sysMsgBox0 As New FrmMsgBox
-    sysMsgBox0.Init(prompt, Buttons, title)
-    sysMsgBox0.SetLang()
+    Dim frmMsgBx As New FrmMsgBox
+    frmMsgBx.Init(prompt, Buttons, title)
+    frmMsgBx.SetLang()
     ' Keeps the box in front of other windows even when its caller is not the active window.
-    sysMsgBox0.TopMost = True
-    sysMsgBox0.ShowDialog()
-    sysMsgBox0.Dispose()
+    frmMsgBx.TopMost = True
+    frmMsgBx.ShowDialog()
+    frmMsgBx.Dispose()
     ' Stays 0, which no SysMsgBoxResult member holds, if the box is closed without clicking a
     ' button.
-    Return sysMsgBox0.MsgBoxResult
+    Return frmMsgBx.MsgBoxResult
   End Function
 
 End Module
