@@ -53,8 +53,8 @@ Public Class ClsAid
     Public Event AidResponseParsedEvent(ByRef mac As String, ByRef ip As String, ByRef msg As String)
     Public Event AidUdpSendEvent(ByVal targetmac As String, ByVal targetip As String, ByVal cmd As Byte, ByVal data() As Byte)
     Public Event AidUpgradeProgressEvent(ByVal mac As String, ByVal ip As String, ByVal total As Integer, ByVal progress As Integer, ByVal msg As String)
-    Public Event AidUpgardeAffirmEvent(ByVal mac As String, ByVal ip As String, ByVal msg As String)
-    Public Event AidUpgardeCheckEvent(ByVal mac As String, ByVal ip As String, ByVal msg As String)
+    Public Event AidUpgradeAffirmEvent(ByVal mac As String, ByVal ip As String, ByVal msg As String)
+    Public Event AidUpgradeCheckEvent(ByVal mac As String, ByVal ip As String, ByVal msg As String)
     Public Event AidUpgradeResultEvent(ByVal mac As String, ByVal ip As String, ByVal result As Integer, ByVal msg As String)
 
     Private WithEvents m_Udp As ClsUdp
@@ -206,7 +206,7 @@ Public Class ClsAid
                     FinishUpgrade(3)
                     Exit Sub
                 End If
-                RaiseEvent AidUpgardeAffirmEvent(mac, ip, texts.GetUnit("affirm").GetText())
+                RaiseEvent AidUpgradeAffirmEvent(mac, ip, texts.GetUnit("affirm").GetText())
                 SendNextPage()
             Case CMD_UPGRADE_PAGE
                 If status <> 0 Then
@@ -218,7 +218,7 @@ Public Class ClsAid
                 SendNextPage()
             Case CMD_UPGRADE_CHECK
                 Dim pages As Integer = bytes(15) * 256 + bytes(16)
-                RaiseEvent AidUpgardeCheckEvent(mac, ip, texts.GetUnit(If(status = 0, "checked", "checkerror")).GetText() & " (" & pages & ")")
+                RaiseEvent AidUpgradeCheckEvent(mac, ip, texts.GetUnit(If(status = 0, "checked", "checkerror")).GetText() & " (" & pages & ")")
                 UdpSend(mac, ip, CMD_UPGRADE_END, Nothing)
             Case CMD_UPGRADE_END
                 FinishUpgrade(status)

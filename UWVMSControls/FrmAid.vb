@@ -124,7 +124,7 @@ Public Class FrmAid
             If receivedBytes(receivedBytes.Length - 1) <> SysUtility.ClsUtility.Bin2Dec(Strings.Right(SysUtility.ClsUtility.Dec2Bin(modulus), 8)) Then Exit Sub
 
             Select Case cmd
-                Case &H35
+                Case ClsAid.CMD_RESTART
                     If receivedBytes.Length > 14 AndAlso receivedBytes(14) = 0 Then
 
                     End If
@@ -132,7 +132,7 @@ Public Class FrmAid
                 Case &H51
 
 
-                Case &H60
+                Case ClsAid.CMD_UPGRADE_START
                     ' In this reply the IP starts at offset 14 and the MAC at offset 6.
                     ip = GetIPFormat(receivedBytes, 14)
                     mac = GetMacFormat(receivedBytes, 6)
@@ -149,7 +149,7 @@ Public Class FrmAid
 
                     End If
 
-                Case &H61
+                Case ClsAid.CMD_UPGRADE_PAGE
                     Try
                         If receivedBytes.Length > 14 AndAlso receivedBytes(14) = 0 Then
 
@@ -162,7 +162,7 @@ Public Class FrmAid
                     End Try
 
 
-                Case &H62
+                Case ClsAid.CMD_UPGRADE_CHECK
                     Try
 
                         If receivedBytes.Length > 16 AndAlso receivedBytes(14) = 0 Then
@@ -177,7 +177,7 @@ Public Class FrmAid
                         Throw ex
 
                     End Try
-                Case &H63
+                Case ClsAid.CMD_UPGRADE_END
 
                     ' This is -1 when the frame carries no result byte. No message is shown then,
                     ' but the list is still re-enabled.
@@ -218,9 +218,9 @@ Public Class FrmAid
 
                     Select Case cmd
 
-                        Case &H33, &H35
+                        Case ClsAid.CMD_NETWORK_MODIFY, ClsAid.CMD_RESTART
 
-                            ' A 0x33 or 0x35 reply triggers a new search so the device list
+                            ' A network modify or restart reply triggers a new search so the device list
                             ' refreshes.
                             m_Aid.UdpAidSearch()
 
@@ -327,16 +327,16 @@ Public Class FrmAid
         TpResponse.Text = frmLangUnit.GetUnit("TabDebug").GetUnit("TpResponse").GetText()
         TpDebug.Text = frmLangUnit.GetUnit("TabDebug").GetUnit("TpDebug").GetText()
 
-        CCboIPSelect.CaptionL = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmAid").GetUnit("CCboIPSelect").GetText()
-        CCboLang.CaptionL = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmAid").GetUnit("CCboLang").GetText()
+        CCboIPSelect.CaptionL = frmLangUnit.GetUnit("CCboIPSelect").GetText()
+        CCboLang.CaptionL = frmLangUnit.GetUnit("CCboLang").GetText()
         ' A Nothing Tag means disconnected. While connected the Tag holds the button text.
         If BtnIPSelect.Tag Is Nothing Then
 
-            BtnIPSelect.Text = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmAid").GetUnit("BtnIPSelect").GetUnit("connect").GetText()
+            BtnIPSelect.Text = frmLangUnit.GetUnit("BtnIPSelect").GetUnit("connect").GetText()
 
         Else
 
-            BtnIPSelect.Text = G_LangWK.GetUnit("uwvmscontrols").GetUnit("FrmAid").GetUnit("BtnIPSelect").GetUnit("disconnect").GetText()
+            BtnIPSelect.Text = frmLangUnit.GetUnit("BtnIPSelect").GetUnit("disconnect").GetText()
 
         End If
 
@@ -489,13 +489,13 @@ Public Class FrmAid
     End Sub
 
 
-    Private Sub m_Aid_AidUpgardeAffirmEvent(mac As String, ip As String, msg As String) Handles m_Aid.AidUpgardeAffirmEvent
+    Private Sub m_Aid_AidUpgradeAffirmEvent(mac As String, ip As String, msg As String) Handles m_Aid.AidUpgradeAffirmEvent
 
         CtlAid1.SetUpgradeText(msg)
 
     End Sub
 
-    Private Sub m_Aid_AidUpgardeCheckEvent(mac As String, ip As String, msg As String) Handles m_Aid.AidUpgardeCheckEvent
+    Private Sub m_Aid_AidUpgradeCheckEvent(mac As String, ip As String, msg As String) Handles m_Aid.AidUpgradeCheckEvent
 
         CtlAid1.SetUpgradeText(msg)
 

@@ -51,8 +51,8 @@ Module ModMain
             Try
                 Dim vLinesLang As String() = System.IO.File.ReadAllLines(vInstallFile)
 
-                For Each linel In vLinesLang
-                    Dim trimmedLine As String = linel.Trim()
+                For Each line In vLinesLang
+                    Dim trimmedLine As String = line.Trim()
                     If trimmedLine.StartsWith("UILanguage=", StringComparison.OrdinalIgnoreCase) Then
                         ' A non-numeric value makes CInt throw; the catch only logs it, and the
                         ' installer file is still deleted below.
