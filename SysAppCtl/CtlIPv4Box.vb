@@ -110,19 +110,19 @@ Public Class CtlIPv4Box
         LblCaptionR.Height = LblCaptionL.Height
     End Sub
 
-    Private Sub CtlIPv4InputBox_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles MyBase.Layout
+    Private Sub CtlIPv4Box_Layout(ByVal sender As Object, ByVal e As System.Windows.Forms.LayoutEventArgs) Handles MyBase.Layout
         SetSize()
     End Sub
 
-    Private Sub CtlIPv4InputBox_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
+    Private Sub CtlIPv4Box_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Resize
         SetSize()
     End Sub
 
-    Private Sub CtlIPv4InputBox_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
+    Private Sub CtlIPv4Box_SizeChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.SizeChanged
         SetSize()
     End Sub
 
-    Private Sub CtlIPv4InputBox_FontChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.FontChanged
+    Private Sub CtlIPv4Box_FontChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.FontChanged
         SetSize()
     End Sub
 
