@@ -319,6 +319,10 @@ Public Class ValueControlTests
     <Fact>
     Public Sub PictureButtonEnlargesOnEachHoverAfterAClick()
         Dim button = ControlTests.OnForm(New CtlPicButton With {.IsShowClickedImage = True})
+        ' The pointer that earlier tests left on the screen is moved off the form: a real hover
+        ' would enlarge the button again.
+        Dim form = button.FindForm()
+        Process.Start("xdotool", "mousemove " & (form.Right + 20) & " " & (form.Bottom + 20)).WaitForExit()
         Dim small = Member(Of PictureBox)(button, "PictureBox2")
         Dim raise = Sub(name As String) GetType(Control).GetMethod(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(small, {EventArgs.Empty})
         raise("OnMouseEnter")
@@ -327,7 +331,7 @@ Public Class ValueControlTests
         Assert.True(WaitFor(Function() small.Visible AndAlso Not Member(Of Timer)(button, "TmrIsShowBigPicture").Enabled))
         raise("OnMouseEnter")
         Assert.True(Member(Of PictureBox)(button, "PictureBox1").Visible)
-        button.FindForm().Close()
+        form.Close()
     End Sub
 
     <Fact>
